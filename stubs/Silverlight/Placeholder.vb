@@ -1,0 +1,2 @@
+Public Class Placeholder
+End Class
