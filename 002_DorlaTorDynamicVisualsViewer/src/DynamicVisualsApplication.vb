@@ -11,8 +11,8 @@ Imports DorlaTor.DynamicVisuals.Viewer.Libraries
 Public Class DynamicVisualsApplication
     Implements IApplication
 
-    Public Event Redone(ByVal sender As IApplication, Data As Object) Implements IApplication.Redone
-    Public Event Undone(ByVal sender As IApplication, data As Object) Implements IApplication.Undone
+    Public Event Redone(ByVal sender As IApplication, ByVal previousWorkspace As IWorkspace) Implements IApplication.Redone
+    Public Event Undone(ByVal sender As IApplication, ByVal previousWorkspace As IWorkspace) Implements IApplication.Undone
 
     Public Event AddedLibrary(ByVal sender As IApplication, ByVal library As libraries.Library) Implements IApplication.AddedLibrary
     Public Event SettedWayPointLocation(sender As IApplication) Implements IApplication.SettedWayPointLocation
@@ -77,7 +77,7 @@ Public Class DynamicVisualsApplication
     Public Event RenamingEvent(sender As IApplication, cancel As Boolean) Implements IApplication.RenamingEvent
     Public Event ArrangementChanged(sender As IApplication) Implements IApplication.ArrangementChanged
     Public Event ArrangementChanging(sender As IApplication, cancel As Boolean) Implements IApplication.ArrangementChanging
-    Public Event LibraryRequired(sender As IApplication, libraryName As String, libraryId As System.Guid) Implements IApplication.LibraryRequired
+    Public Event LibraryRequired(sender As IApplication, acquiredLibrary As Boolean) Implements IApplication.LibraryRequired
     Public Event OpenedCommunityWorkspace(sender As IApplication, workspace As IWorkspace) Implements IApplication.OpenedCommunityWorkspace
     Public Event RedoCountChanged(sender As IApplication) Implements IApplication.RedoCountChanged
     Public Event UndoCountChanged(sender As IApplication) Implements IApplication.UndoCountChanged
@@ -115,7 +115,7 @@ Public Class DynamicVisualsApplication
     Private _RedoWorkspaces As New List(Of IWorkspace)
     Private _IsUnlocked As Boolean = False
 
-    Public Property CommunityService As Services.ICommunityService
+    Public Property CommunityService As Services.ICommunityService Implements IApplication.CommunityService
         Get
             Return _CommunityService
         End Get
@@ -124,7 +124,7 @@ Public Class DynamicVisualsApplication
         End Set
     End Property
 
-    Public Property LibraryRootFolder As String
+    Public Property LibraryRootFolder As String Implements IApplication.LibraryRootFolder
         Get
             Return _LibraryRootFolder
         End Get
@@ -133,7 +133,7 @@ Public Class DynamicVisualsApplication
         End Set
     End Property
 
-    Public Property ResourceEngine As IResourceEngine
+    Public Property ResourceEngine As IResourceEngine Implements IApplication.ResourceEngine
         Get
             Return _ResourceEngine
         End Get
@@ -264,7 +264,7 @@ Public Class DynamicVisualsApplication
         End Set
     End Property
 
-    Public Property CommunityServiceUri As String
+    Public Property CommunityServiceUri As String Implements IApplication.CommunityServiceUri
         Get
             Return _CommunityServiceUri
         End Get
@@ -299,7 +299,7 @@ Public Class DynamicVisualsApplication
         End Get
     End Property
 
-    Public Property UndoMax As Integer
+    Public Property UndoMax As Integer Implements IApplication.UndoMax
         Get
             Return _UndoMax
         End Get
@@ -318,7 +318,7 @@ Public Class DynamicVisualsApplication
     ''' ResourceEngine must be assigned before this is called. The event is raised only after the
     ''' engine has the library.
     ''' </summary>
-    Public Sub AddLibrary(ByVal library As Libraries.Library)
+    Public Sub AddLibrary(ByVal library As Libraries.Library) Implements IApplication.AddLibrary
         _ResourceEngine.AddLibrary(library)
         RaiseEvent AddedLibrary(Me, library)
     End Sub
@@ -348,7 +348,7 @@ Public Class DynamicVisualsApplication
                             ' Removing inside the For Each would change the collection being
                             ' enumerated and throw.
                             Dim index As Integer = -1
-                            For Each command In eventy.Commands
+                            For Each command As ICommand In eventy.Commands
                                 If command.CommandId = commandId Then
                                     index = eventy.Commands.IndexOf(command)
                                 End If
@@ -937,7 +937,7 @@ Public Class DynamicVisualsApplication
             For Each whenItem In _Workspace.Whens
                 Dim stash As ICommand = Nothing
                 If whenItem.Commands.Count > 0 Then
-                    For Each command In whenItem.Commands
+                    For Each command As ICommand In whenItem.Commands
                         If command.CommandId = commandId Then
                             stash = command
                             Exit For
@@ -1108,7 +1108,7 @@ Public Class DynamicVisualsApplication
     ''' Opens a workspace object given by the caller, with the same library download rules as Open.
     ''' The undo history and the storage path are not reset.
     ''' </summary>
-    Public Sub OpenCommunityWorkspace(workspace As IWorkspace)
+    Public Sub OpenCommunityWorkspace(workspace As IWorkspace) Implements IApplication.OpenCommunityWorkspace
         If HaveAllNeededLibraries(workspace) = True Then
             _Workspace = workspace
             RaiseEvent Opened(Me, False)
@@ -1328,7 +1328,7 @@ Public Class DynamicVisualsApplication
         Return result
     End Function
 
-    Public Function Unlock(productKey As String) As Boolean
+    Public Function Unlock(productKey As String) As Boolean Implements IApplication.Unlock
         Return True
     End Function
 End Class

@@ -11,6 +11,6 @@ Public Interface ILandscape
     ''' This is a jagged array, so each row may hold a different number of land units.
     ''' </summary>
     Property Units As ILandUnit()()
-    Property Color As Windows.Media.Color
+    Property Color As Color
 
 End Interface

@@ -57,10 +57,10 @@ Partial Public Class Page
 
 #Region " Events "
 
-    Private Sub ThingLocation_Changed(ByVal sender As DorlaTor.DynamicVisuals.IThing)
+    Private Sub ThingLocation_Changed(ByVal sender As IThing)
         _UpdateUiLocations.Add(New UpdateUiLocation With {.Canvas = sender.Tag, .X = sender.Location.X, .Y = sender.Location.Z})
     End Sub
-    Private Sub ThingState_Changed(ByVal sender As DorlaTor.DynamicVisuals.IThing)
+    Private Sub ThingState_Changed(ByVal sender As IThing)
         Dim cnv As Canvas
         With sender
             cnv = Nothing

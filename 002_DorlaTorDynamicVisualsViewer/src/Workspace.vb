@@ -18,6 +18,28 @@ Public Class Workspace
         Return ""
     End Function
 
+    ''' <summary>
+    ''' The element's child markup, or its text where it holds no elements; "" for Nothing.
+    ''' </summary>
+    Friend Shared Function InnerXml(ByVal element As XElement) As String
+        If element Is Nothing Then Return ""
+        If Not element.HasElements Then Return element.Value
+        Return String.Concat(element.Nodes().Select(Function(node) node.ToString(SaveOptions.DisableFormatting)))
+    End Function
+
+    ''' <summary>
+    ''' An element holding the markup as literal child elements, or as text where it does not parse.
+    ''' </summary>
+    Friend Shared Function MarkupElement(ByVal name As String, ByVal markup As String) As XElement
+        Dim result As New XElement(name)
+        Try
+            result.Add(XElement.Parse("<r>" & markup & "</r>").Nodes())
+        Catch ex As XmlException
+            result.Value = markup
+        End Try
+        Return result
+    End Function
+
     Public Shared Function FromXml(ByVal xml As String) As IWorkspace
         Dim loadedWorkspace As New Workspace
         loadedWorkspace.WorkspaceId = System.Guid.NewGuid

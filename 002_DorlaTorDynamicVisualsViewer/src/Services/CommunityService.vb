@@ -32,7 +32,10 @@ Namespace Services
         Public Event AddingWorkspace As ICommunityService.AddingWorkspaceEventHandler Implements ICommunityService.AddingWorkspace
 
         Dim _ServiceUri As String = ""
-        Private WithEvents _Ws As New DorlaTor.DynamicVisuals.Viewer.com.DorlaTor.DynamicVisuals_CommunityServiceSoapClient
+        ''' <summary>
+        ''' Made when ServiceUri is set: a SOAP 1.1 client on that address, with no configuration file.
+        ''' </summary>
+        Private WithEvents _Ws As DorlaTor.DynamicVisuals.Viewer.com.DorlaTor.DynamicVisuals_CommunityServiceSoapClient
 
         ''' <summary>
         ''' A Nothing or empty array leaves the collection unchanged.
@@ -127,15 +130,13 @@ Namespace Services
             End Get
         End Property
 
-        ''' <summary>
-        ''' Setting this does not change the endpoint _Ws uses.
-        ''' </summary>
         Public Property ServiceUri As String Implements ICommunityService.ServiceUri
             Get
                 Return _ServiceUri
             End Get
             Set(value As String)
                 _ServiceUri = value
+                _Ws = New com.DorlaTor.DynamicVisuals_CommunityServiceSoapClient(New BasicHttpBinding(), New EndpointAddress(value))
             End Set
         End Property
 

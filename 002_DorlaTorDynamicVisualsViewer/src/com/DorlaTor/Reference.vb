@@ -276,6 +276,28 @@ Namespace com.DorlaTor
     End Class
 
     ''' <summary>
+    ''' The request body element is "GetTags" in the service namespace.
+    ''' </summary>
+    <System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"), _
+     System.ServiceModel.MessageContractAttribute(IsWrapped:=False)> _
+    Public Class GetTagsRequest
+        
+        <System.ServiceModel.MessageBodyMemberAttribute(Name:="GetTags", [Namespace]:="http://service.dorlator.com/dynamicvisualscommunityservice.aspx", _
+            Order:=0)> _
+        Public Body As GetTagsRequestBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
+        Public Sub New(ByVal Body As GetTagsRequestBody)
+            MyBase.New
+            Me.Body = Body
+        End Sub
+    End Class
+
+    ''' <summary>
     ''' The single Guid member has no EmitDefaultValue setting, so it is always sent.
     ''' </summary>
     <System.Diagnostics.DebuggerStepThroughAttribute(), _
@@ -341,6 +363,28 @@ Namespace com.DorlaTor
     End Class
 
     ''' <summary>
+    ''' The request body element is "Search" in the service namespace.
+    ''' </summary>
+    <System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"), _
+     System.ServiceModel.MessageContractAttribute(IsWrapped:=False)> _
+    Public Class SearchRequest
+        
+        <System.ServiceModel.MessageBodyMemberAttribute(Name:="Search", [Namespace]:="http://service.dorlator.com/dynamicvisualscommunityservice.aspx", _
+            Order:=0)> _
+        Public Body As SearchRequestBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
+        Public Sub New(ByVal Body As SearchRequestBody)
+            MyBase.New
+            Me.Body = Body
+        End Sub
+    End Class
+
+    ''' <summary>
     ''' query is left out of the message when it is Nothing.
     ''' </summary>
     <System.Diagnostics.DebuggerStepThroughAttribute(), _
@@ -358,6 +402,49 @@ Namespace com.DorlaTor
         Public Sub New(ByVal query As String)
             MyBase.New
             Me.query = query
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The reply body element is "SearchResponse" in the service namespace.
+    ''' </summary>
+    <System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"), _
+     System.ServiceModel.MessageContractAttribute(IsWrapped:=False)> _
+    Public Class SearchResponse
+        
+        <System.ServiceModel.MessageBodyMemberAttribute(Name:="SearchResponse", [Namespace]:="http://service.dorlator.com/dynamicvisualscommunityservice.aspx", _
+            Order:=0)> _
+        Public Body As SearchResponseBody
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
+        Public Sub New(ByVal Body As SearchResponseBody)
+            MyBase.New
+            Me.Body = Body
+        End Sub
+    End Class
+
+    <System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0"), _
+     System.Runtime.Serialization.DataContractAttribute([Namespace]:="http://service.dorlator.com/dynamicvisualscommunityservice.aspx")> _
+    Public Class SearchResponseBody
+        
+        ''' <summary>
+        ''' This stays Nothing when the reply leaves the element out.
+        ''' </summary>
+        <System.Runtime.Serialization.DataMemberAttribute(EmitDefaultValue:=false, Order:=0)> _
+        Public SearchResult As String
+        
+        Public Sub New()
+            MyBase.New
+        End Sub
+        
+        Public Sub New(ByVal SearchResult As String)
+            MyBase.New
+            Me.SearchResult = SearchResult
         End Sub
     End Class
 
@@ -564,6 +651,75 @@ Namespace com.DorlaTor
             Get
                 Me.RaiseExceptionIfNecessary
                 Return CType(Me.results(0),String)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' This has the same shape as the other completion types, and Result is the tag list.
+    ''' </summary>
+    <System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0")> _
+    Public Class GetTagsCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Public Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        Public ReadOnly Property Result() As ArrayOfString
+            Get
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),ArrayOfString)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' This has the same shape as the other completion types, and Result is the search result markup.
+    ''' </summary>
+    <System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0")> _
+    Public Class SearchCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Public Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        Public ReadOnly Property Result() As String
+            Get
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),String)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' This has the same shape as the other completion types, and Result is the Boolean reply.
+    ''' </summary>
+    <System.Diagnostics.DebuggerStepThroughAttribute(), _
+     System.CodeDom.Compiler.GeneratedCodeAttribute("System.ServiceModel", "3.0.0.0")> _
+    Public Class PingCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Public Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        Public ReadOnly Property Result() As Boolean
+            Get
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),Boolean)
             End Get
         End Property
     End Class

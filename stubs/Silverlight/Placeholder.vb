@@ -1,2 +1,0 @@
-Public Class Placeholder
-End Class
