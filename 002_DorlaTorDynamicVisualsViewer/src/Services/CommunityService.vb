@@ -66,28 +66,51 @@ Namespace Services
                 MessageBox.Show("Unable to connect to the Internet.")
             End Try
             If success Then
-                RaiseEvent LibraryAdded(Me, library)
+                RaiseEvent LibraryAdded(Me, library, library.ID)
             End If
         End Sub
 
-        Public Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags() As String) Implements ICommunityService.AddWorkspace
+        Public Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags() As String, resourceEngine As IResourceEngine) Implements ICommunityService.AddWorkspace
             RaiseEvent AddingWorkspace(Me, workspace)
             Dim success As Boolean = False
+            ' A new id is made on every call, so uploading the same workspace twice creates
+            ' two entries.
+            Dim uploadId As Guid = Guid.NewGuid
             Try
                 Dim stringTags As New DorlaTor.DynamicVisuals.Viewer.com.DorlaTor.ArrayOfString
                 AddRange(stringTags, tags)
-                ' A new id is made on every call, so uploading the same workspace twice creates
-                ' two entries. This argument is 2 here where AddLibrary passes 1.
-                Me._Ws.CreateContentAsync(User, Password, Guid.NewGuid, name, description,
-                                          author, website, workspace.ToXml, 2, 1, 1, stringTags)
+                ' This argument is 2 here where AddLibrary passes 1.
+                Me._Ws.CreateContentAsync(User, Password, uploadId, name, description,
+                                          author, website, WithLibraries(workspace, resourceEngine), 2, 1, 1, stringTags)
                 success = True
             Catch
                 MessageBox.Show("Unable to connect to the Internet.")
             End Try
             If success Then
-                RaiseEvent WorkspaceAdded(Me, workspace)
+                RaiseEvent WorkspaceAdded(Me, workspace, uploadId)
             End If
         End Sub
+
+        ''' <summary>
+        ''' The workspace's XML with each library that its things use, as the resource engine holds
+        ''' it, added inside the root element, so that the upload plays without the user's libraries.
+        ''' </summary>
+        Private Shared Function WithLibraries(workspace As IWorkspace, resourceEngine As IResourceEngine) As String
+            Dim doc As XDocument = XDocument.Parse(workspace.ToXml)
+            For Each libraryId In workspace.Environment.Things.Select(Function(thing) thing.LibraryId).Distinct
+                Dim library As Libraries.Library = resourceEngine.GetLibrary(libraryId)
+                If library IsNot Nothing Then doc.Root.Add(library.ToXElement)
+            Next
+            Return doc.ToString
+        End Function
+
+        ''' <summary>
+        ''' The definition's root element tells a library from a workspace, which holds the
+        ''' libraries it uses.
+        ''' </summary>
+        Private Shared Function IsLibrary(xaml As String) As Boolean
+            Return XDocument.Parse(xaml).Root.Name = Libraries.Library.ElementName
+        End Function
 
         Public Sub GetComments(contentInfo As ContentInfo) Implements ICommunityService.GetComments
 
@@ -99,9 +122,27 @@ Namespace Services
             Me._Ws.GetContentDefinitionAsync(id)
         End Sub
 
+        ''' <summary>
+        ''' Blocks until the server answers. The Library or Workspace, or Nothing when there is no
+        ''' such content or the call fails.
+        ''' </summary>
         Public Function GetContentNow(id As System.Guid) As Object Implements ICommunityService.GetContentNow
-            Dim result As Object
-
+            Dim result As Object = Nothing
+            RaiseEvent RetrievingContent(Me, "")
+            Try
+                Dim channel As DynamicVisuals_CommunityServiceSoap = Me._Ws
+                Dim xaml As String = channel.EndGetContentDefinition(channel.BeginGetContentDefinition(
+                    New GetContentDefinitionRequest(New GetContentDefinitionRequestBody(id)), Nothing, Nothing)).Body.GetContentDefinitionResult
+                If Not String.IsNullOrEmpty(xaml) AndAlso XamlAcceptor.AcceptXaml(xaml) Then
+                    If IsLibrary(xaml) Then
+                        result = Libraries.Library.FromXml(xaml)(0)
+                    Else
+                        result = Workspace.FromXml(xaml)
+                    End If
+                End If
+            Catch
+                MessageBox.Show("Unable to connect to the Internet.")
+            End Try
             Return result
         End Function
 
@@ -185,9 +226,7 @@ Namespace Services
                 ' A null or empty result raises no event and shows no message.
                 If Not String.IsNullOrEmpty(xaml) Then
                     If XamlAcceptor.AcceptXaml(xaml) Then
-                        ' This substring alone decides between library and workspace; any other
-                        ' accepted XAML is parsed as a workspace.
-                        If xaml.Contains("<DorlaTorDynamicVisualsLibrary") Then
+                        If IsLibrary(xaml) Then
                             Dim foundLibraries() As Libraries.Library = Libraries.Library.FromXml(xaml)
                             ' Only the first library is raised and any others in the document are
                             ' dropped; zero libraries raises nothing.
@@ -195,6 +234,11 @@ Namespace Services
                                 RaiseEvent LibraryRetrieved(Me, foundLibraries(0))
                             End If
                         Else
+                            ' The libraries the workspace holds come first, so that it opens
+                            ' with them.
+                            For Each embeddedLibrary In Libraries.Library.FromXml(xaml)
+                                RaiseEvent LibraryRetrieved(Me, embeddedLibrary)
+                            Next
                             Dim workspaces As IWorkspace = Workspace.FromXml(xaml)
                             RaiseEvent WorkspaceRetrieved(Me, CType(workspaces, Workspace))
                         End If
@@ -221,7 +265,7 @@ Namespace Services
 
             Dim Xml As String = e.Result
             Dim doc As XDocument = XDocument.Load(XmlReader.Create(New StringReader(Xml)))
-            Dim contentInfoElements = From item In doc.Elements Where item.Name = "ContentInfo"
+            Dim contentInfoElements = From item In doc.Descendants Where item.Name = "ContentInfo"
 
             Dim contentInfoObject As ContentInfo
             If contentInfoElements.Count > 0 Then
