@@ -32,7 +32,7 @@ Namespace System.Windows
 
         Public Sub New()
             _Current = Me
-            Deployment.Current.Dispatcher = Dispatcher.CurrentDispatcher
+            Deployment.Current.Dispatcher = New DeploymentDispatcher
         End Sub
 
         Public Shared ReadOnly Property Current As Application
@@ -90,7 +90,19 @@ Namespace System.Windows
             End Get
         End Property
         ''' <summary>The UI thread's dispatcher: the thread that created the Application.</summary>
-        Public Property Dispatcher As Dispatcher = Dispatcher.CurrentDispatcher
+        Public Property Dispatcher As New DeploymentDispatcher
+    End Class
+
+    ''' <summary>
+    ''' The UI thread's dispatcher as Deployment hands it out. Mono's WindowsBase Dispatcher lacks
+    ''' BeginInvoke(Delegate, ParamArray Object()), so this forwards it to an overload Mono has.
+    ''' </summary>
+    Public Class DeploymentDispatcher
+        Public ReadOnly Property Dispatcher As Dispatcher = Dispatcher.CurrentDispatcher
+
+        Public Function BeginInvoke(ByVal method As [Delegate], ByVal ParamArray args() As Object) As DispatcherOperation
+            Return Dispatcher.BeginInvoke(DispatcherPriority.Normal, New Action(Sub() method.DynamicInvoke(args)))
+        End Function
     End Class
 
     Public Enum MessageBoxButton

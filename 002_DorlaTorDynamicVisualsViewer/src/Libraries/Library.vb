@@ -19,7 +19,7 @@ Namespace Libraries
         Public Property Items As New List(Of LibraryItem)
 
         Public Function ToXml() As String
-            Return ToXElement().ToString()
+            Return ToXElement().ToString(SaveOptions.DisableFormatting)
         End Function
 
         Friend Function ToXElement() As XElement
