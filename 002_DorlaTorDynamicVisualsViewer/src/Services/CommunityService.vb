@@ -128,7 +128,6 @@ Namespace Services
         ''' </summary>
         Public Function GetContentNow(id As System.Guid) As Object Implements ICommunityService.GetContentNow
             Dim result As Object = Nothing
-            RaiseEvent RetrievingContent(Me, "")
             Try
                 Dim channel As DynamicVisuals_CommunityServiceSoap = Me._Ws
                 Dim xaml As String = channel.EndGetContentDefinition(channel.BeginGetContentDefinition(
