@@ -621,7 +621,7 @@ Public Class DynamicVisualsApplication
     Public Sub Open(ByVal storagePath As Object, ByVal flags As Object) Implements IApplication.Open
         Dim filePath As String = CStr(storagePath)
         If File.Exists(filePath) Then
-            Dim contents As String = XDocument.Load(filePath).ToString
+            Dim contents As String = XDocument.Load(filePath, LoadOptions.PreserveWhitespace).ToString(SaveOptions.DisableFormatting)
             Dim workspace As IWorkspace = Global.DorlaTor.DynamicVisuals.Viewer.Workspace.FromXml(contents)
 
             ' History is cleared only after a load succeeds. A failed or cancelled open leaves the
@@ -730,10 +730,19 @@ Public Class DynamicVisualsApplication
         Return result
     End Function
 
+    ''' <summary>
+    ''' Writes the workspace to StoragePath as a workspace file (.xsw).
+    ''' </summary>
     Public Sub Save() Implements IApplication.Save
+        RaiseEvent Saving(Me, False)
+        File.WriteAllText(CStr(_StoragePath), _Workspace.ToXml)
+        RaiseEvent Saved(Me)
     End Sub
 
     Public Sub SaveAs(ByVal storagePath As Object, ByVal flags As Object) Implements IApplication.SaveAs
+        _StoragePath = storagePath
+        _StorageFlags = flags
+        Save()
     End Sub
 
     ''' <summary>

@@ -14,8 +14,66 @@ Public Class Workspace
     Public Function CreateWhen(ByVal conditions() As ICondition, ByVal commands() As ICommand) As System.Guid Implements IWorkspace.CreateWhen
     End Function
 
+    ''' <summary>
+    ''' The workspace in the shape FromXml reads. Numbers are written in the current culture, as
+    ''' FromXml parses them, and the text is left unformatted so that literal XAML keeps its
+    ''' whitespace.
+    ''' </summary>
     Public Function ToXml() As String Implements IWorkspace.ToXml
-        Return ""
+        Dim things As New XElement("Things")
+        For Each thing As IThing In Environment.Things
+            Dim thingElement As New XElement("Thing", New XAttribute("ID", thing.ThingId), New XAttribute("Name", If(thing.Name, "")),
+                New XAttribute("X", thing.Location.X.ToString("R")), New XAttribute("Y", thing.Location.Y.ToString("R")),
+                New XAttribute("Z", thing.Location.Z.ToString("R")), New XAttribute("Library", thing.LibraryId),
+                New XAttribute("Item", If(thing.LibraryItemName, "")), New XAttribute("State", If(thing.State, "")),
+                New XElement("States", thing.States.Select(Function(state) New XElement("State", state))))
+            If Not String.IsNullOrEmpty(thing.XAML) Then thingElement.Add(MarkupElement("XAML", thing.XAML))
+            thingElement.Add(New XElement("Events", thing.Events.Select(Function(e) New XElement("Event", New XAttribute("ID", e.EventId),
+                New XAttribute("Name", If(e.Name, "")), e.Commands.Select(AddressOf CommandElement)))))
+            things.Add(thingElement)
+        Next
+        Dim conditions As New XElement("Conditions")
+        For Each whenItem As IWhen In Whens
+            Dim conditionElement As New XElement("Condition", New XAttribute("ID", whenItem.WhenId), New XAttribute("Name", If(whenItem.Name, "")))
+            For Each isState As IsThingStateCondition In whenItem.Conditions.OfType(Of IsThingStateCondition)()
+                conditionElement.Add(New XElement("Criteria", New XAttribute("ID", isState.ConditionId), New XAttribute("Name", IsThingStateCondition.GetName()),
+                    New XElement(IsThingStateCondition.GetName(), New XAttribute("ThingID", isState.ThingId), New XAttribute("State", If(isState.State, "")))))
+            Next
+            conditionElement.Add(whenItem.Commands.Select(AddressOf CommandElement))
+            conditions.Add(conditionElement)
+        Next
+        Dim c As Color = Environment.Landscape.Color
+        Return New XElement("DorlaTorDynamicVisualsWorkspace", New XAttribute("ID", WorkspaceId), New XAttribute("FrameRate", FrameRate.ToString()),
+            New XElement("Environment", New XAttribute("DefaultViewIs3D", Environment.DefaultViewIs3D.ToString()),
+                New XElement("Landscape", New XAttribute("Color", String.Join(",", c.A, c.R, c.G, c.B))), things),
+            conditions).ToString(SaveOptions.DisableFormatting)
+    End Function
+
+    ''' <summary>
+    ''' A Command element holding one payload element named after the command. An unknown command
+    ''' gets none, and FromXml skips it.
+    ''' </summary>
+    Private Shared Function CommandElement(ByVal command As ICommand) As XElement
+        Dim payload As XElement = Nothing
+        Select Case command.Name
+            Case MoveThingCommand.GetName()
+                Dim moveCommand As MoveThingCommand = command
+                payload = New XElement("MoveThing", New XAttribute("Duration", moveCommand.Duration.ToString()), New XAttribute("ThingID", moveCommand.ThingId),
+                    New XAttribute("X", moveCommand.Point.X.ToString("R")), New XAttribute("Y", moveCommand.Point.Y.ToString("R")),
+                    New XAttribute("Z", moveCommand.Point.Z.ToString("R")))
+            Case SetStateCommand.GetName()
+                Dim stateCommand As SetStateCommand = command
+                payload = New XElement("SetState", New XAttribute("State", If(stateCommand.State, "")), New XAttribute("ThingID", stateCommand.ThingId),
+                    If(stateCommand.VisualText = "", Nothing, stateCommand.VisualText))
+            Case ExecuteEventCommand.GetName()
+                Dim executeCommand As ExecuteEventCommand = command
+                payload = New XElement("ExecuteEvent", New XAttribute("EventID", executeCommand.EventId), New XAttribute("ThingID", executeCommand.ThingId))
+            Case NarrateCommand.GetName()
+                Dim narrationCommand As NarrateCommand = command
+                payload = New XElement("Narrate", New XAttribute("Duration", narrationCommand.Duration.ToString()), narrationCommand.Text)
+        End Select
+        Return New XElement("Command", New XAttribute("ID", command.CommandId), New XAttribute("Name", command.Name),
+                            New XAttribute("Delay", command.Delay.ToString()), payload)
     End Function
 
     ''' <summary>
@@ -33,7 +91,7 @@ Public Class Workspace
     Friend Shared Function MarkupElement(ByVal name As String, ByVal markup As String) As XElement
         Dim result As New XElement(name)
         Try
-            result.Add(XElement.Parse("<r>" & markup & "</r>").Nodes())
+            result.Add(XElement.Parse("<r>" & markup & "</r>", LoadOptions.PreserveWhitespace).Nodes())
         Catch ex As XmlException
             result.Value = markup
         End Try
