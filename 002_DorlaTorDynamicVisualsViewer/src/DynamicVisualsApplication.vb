@@ -1010,7 +1010,6 @@ Public Class DynamicVisualsApplication
     ''' 3 leaves 3 items, and inserting at 3 puts the item last.
     ''' </summary>
     Private Sub MoveFromTo(ByVal list As List(Of IThing), ByVal fromIndex As Integer, ByVal toIndex As Integer)
-        RecordUndo()
         Dim stash As IThing = list(fromIndex)
         list.RemoveAt(fromIndex)
         list.Insert(toIndex, stash)
@@ -1021,6 +1020,7 @@ Public Class DynamicVisualsApplication
     ''' workspace, so a stored reference alone would change along with it.
     ''' </summary>
     Private Sub RecordUndo()
+        If Not _IsUndoEnabled Then Return
         ' Keeps at most _UndoMax snapshots. With the default of 20, the 21st change drops the
         ' oldest snapshot.
         If _UndoWorkspaces.Count = _UndoMax Then
@@ -1028,12 +1028,13 @@ Public Class DynamicVisualsApplication
         End If
         ' Important: Copy the workspace
         _UndoWorkspaces.Add(EntityCopier.CopyWorkspace(_Workspace))
-        _UndoCount += 1
+        _UndoCount = _UndoWorkspaces.Count
         ' Any new change discards the redo history, because those states branched from a point
         ' that no longer leads to the current one.
         If _RedoCount > 0 Then
             _RedoCount = 0
             _RedoWorkspaces.Clear()
+            RaiseEvent RedoCountChanged(Me)
         End If
         RaiseEvent UndoCountChanged(Me)
     End Sub
@@ -1338,6 +1339,7 @@ Public Class DynamicVisualsApplication
     End Function
 
     Public Function Unlock(productKey As String) As Boolean Implements IApplication.Unlock
+        _IsUnlocked = True
         Return True
     End Function
 End Class

@@ -12,8 +12,8 @@ Public Class EntityCopier
     ''' </summary>
     Public Shared Function CopyWorkspace(ByVal workspace As IWorkspace) As IWorkspace
         'host new environment
-        Dim environmentCopy As New Environment With {.EnvironmentId = workspace.Environment.EnvironmentId}
-        Dim workspaceCopy As New Workspace With {.WorkspaceId = workspace.WorkspaceId, .FrameRate = workspace.FrameRate, .Environment = environmentCopy}
+        Dim environmentCopy As New Environment With {.EnvironmentId = workspace.Environment.EnvironmentId, .DefaultViewIs3D = workspace.Environment.DefaultViewIs3D}
+        Dim workspaceCopy As New Workspace With {.WorkspaceId = workspace.WorkspaceId, .FrameRate = workspace.FrameRate, .Environment = environmentCopy, .Narration = workspace.Narration}
 
         'camera
         If workspace.Environment.Camera IsNot Nothing Then
@@ -100,7 +100,7 @@ Public Class EntityCopier
             For Each sourceThing As IThing In workspace.Environment.Things
                 ' States gets a new list, so adding or removing states on the copy leaves the
                 ' source thing's list alone.
-                Dim thingCopy As New Thing With {.Location = sourceThing.Location, .LibraryId = sourceThing.LibraryId, .Name = sourceThing.Name, .Size = sourceThing.Size, .State = sourceThing.State, .States = New List(Of String)(sourceThing.States.ToArray), .ThingId = sourceThing.ThingId, .LibraryItemName = sourceThing.LibraryItemName, .XAML = sourceThing.XAML}
+                Dim thingCopy As New Thing With {.Location = sourceThing.Location, .LibraryId = sourceThing.LibraryId, .Name = sourceThing.Name, .Size = sourceThing.Size, .State = sourceThing.State, .States = New List(Of String)(sourceThing.States.ToArray), .ThingId = sourceThing.ThingId, .LibraryItemName = sourceThing.LibraryItemName, .XAML = sourceThing.XAML, .VisualText = sourceThing.VisualText}
                 Dim thingCopyI As IThing = thingCopy
                 environmentCopy.Things.Add(thingCopyI)
 
