@@ -66,26 +66,27 @@ Namespace Services
                 MessageBox.Show("Unable to connect to the Internet.")
             End Try
             If success Then
-                RaiseEvent LibraryAdded(Me, library)
+                RaiseEvent LibraryAdded(Me, library, library.ID)
             End If
         End Sub
 
-        Public Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags() As String) Implements ICommunityService.AddWorkspace
+        Public Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags() As String, resourceEngine As IResourceEngine) Implements ICommunityService.AddWorkspace
             RaiseEvent AddingWorkspace(Me, workspace)
+            Dim uploadId As Guid = Guid.NewGuid
             Dim success As Boolean = False
             Try
                 Dim stringTags As New DorlaTor.DynamicVisuals.Viewer.com.DorlaTor.ArrayOfString
                 AddRange(stringTags, tags)
                 ' A new id is made on every call, so uploading the same workspace twice creates
                 ' two entries. This argument is 2 here where AddLibrary passes 1.
-                Me._Ws.CreateContentAsync(User, Password, Guid.NewGuid, name, description,
+                Me._Ws.CreateContentAsync(User, Password, uploadId, name, description,
                                           author, website, workspace.ToXml, 2, 1, 1, stringTags)
                 success = True
             Catch
                 MessageBox.Show("Unable to connect to the Internet.")
             End Try
             If success Then
-                RaiseEvent WorkspaceAdded(Me, workspace)
+                RaiseEvent WorkspaceAdded(Me, workspace, uploadId)
             End If
         End Sub
 

@@ -17,10 +17,10 @@ Public Interface ICommunityService
     Event LibraryRetrieved(ByVal sender As Object, ByVal library As Library)
     Event RetrievingContent(ByVal sender As Object, ByVal name As String)
     Event WorkspaceRetrieved(ByVal sender As Object, ByVal workspace As Workspace)
-    Event LibraryAdded(sender As Object, library As Libraries.Library)
+    Event LibraryAdded(sender As Object, library As Libraries.Library, uploadId As Guid)
     Event AddingLibrary(sender As Object, library As Libraries.Library)
     Event AddingWorkspace(sender As Object, worksapce As Workspace)
-    Event WorkspaceAdded(sender As Object, worksapce As Workspace)
+    Event WorkspaceAdded(sender As Object, worksapce As Workspace, uploadId As Guid)
     Event CommentMade(sender As Object, comment As ContentInfoComment)
     Event Searching(sender As Object, query As String)
     Event Searched(sender As Object, results As ContentInfo())
@@ -37,7 +37,7 @@ Public Interface ICommunityService
     ''' </summary>
     Function GetContentNow(id As Guid) As Object
     Sub AddLibrary(library As Library, tags() As String)
-    Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags As String())
+    Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags As String(), resourceEngine As IResourceEngine)
     Sub MakeComment(comment As ContentInfoComment)
     Sub RateContent(content As Guid, rating As Integer)
     Sub GetComments(contentInfo As ContentInfo)
