@@ -264,6 +264,10 @@ Public Class DynamicVisualsApplication
         End Set
     End Property
 
+    Public Property SilverlightJavascriptFilename As String Implements IApplication.SilverlightJavascriptFilename
+    Public Property SilverlightViewerFilename As String Implements IApplication.SilverlightViewerFilename
+    Public Property PublishHtmlFilename As String Implements IApplication.PublishHtmlFilename
+
     Public Property CommunityServiceUri As String Implements IApplication.CommunityServiceUri
         Get
             Return _CommunityServiceUri

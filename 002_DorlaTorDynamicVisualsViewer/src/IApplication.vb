@@ -102,6 +102,9 @@ Public Interface IApplication
     Property CommunityService() As ICommunityService
     Property LibraryRootFolder() As String
     Property CommunityServiceUri() As String
+    Property SilverlightJavascriptFilename() As String
+    Property SilverlightViewerFilename() As String
+    Property PublishHtmlFilename() As String
     Property ResourceEngine() As IResourceEngine
     Property ApplicationEngine() As IApplicationEngine
     Property Workspace() As IWorkspace
