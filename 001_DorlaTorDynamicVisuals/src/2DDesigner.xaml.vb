@@ -5,6 +5,7 @@ Imports System.IO
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Input
+Imports ICommand = DorlaTor.DynamicVisuals.Viewer.ICommand
 Imports System.Windows.Markup
 Imports System.Windows.Media
 Partial Public Class DesignerWindow
@@ -18,11 +19,6 @@ Partial Public Class DesignerWindow
     Private _MouseDownX As Double
     Private _MouseDownY As Double
 
-    Friend WithEvents ToggleSidePanelsMenuItem As System.Windows.Controls.MenuItem
-    Friend WithEvents Grid2 As System.Windows.Controls.Grid
-    Friend WithEvents ToolboxThings As System.Windows.Controls.ListBox
-    Friend WithEvents DesignerCanvas As System.Windows.Controls.Canvas
-    Friend WithEvents DesignerNarrationMenu As System.Windows.Controls.Menu
 
 #End Region
 

@@ -12,7 +12,6 @@ Partial Public Class DesignerWindow
     ''' Declared WithEvents so that Handles clauses in this partial class can attach to these
     ''' elements of Designer.xaml.
     ''' </summary>
-    Friend WithEvents Designer2DContextMenu As System.Windows.Controls.Menu
     Friend WithEvents MoveHereTitle As System.Windows.Controls.MenuItem
     Friend WithEvents MoveHere025Sec As System.Windows.Controls.MenuItem
     Friend WithEvents MoveHere05Sec As System.Windows.Controls.MenuItem
@@ -20,27 +19,12 @@ Partial Public Class DesignerWindow
     Friend WithEvents MoveHere3Sec As System.Windows.Controls.MenuItem
     Friend WithEvents MoveHere5Sec As System.Windows.Controls.MenuItem
     Friend WithEvents MoveHere10Sec As System.Windows.Controls.MenuItem
-    Friend WithEvents SelectionHalo As System.Windows.Shapes.Rectangle
-    Friend WithEvents RightSplitter As System.Windows.Controls.GridSplitter
-    Friend WithEvents PropertyTabs As System.Windows.Controls.TabControl
     Friend WithEvents EnvironmentTab As System.Windows.Controls.TabItem
-    Friend WithEvents EnvironmentTree As System.Windows.Controls.TreeView
     Friend WithEvents CommunityTab As System.Windows.Controls.TabItem
-    Friend WithEvents SearchTextBox As System.Windows.Controls.TextBox
-    Friend WithEvents SearchButton As System.Windows.Controls.Button
-    Friend WithEvents CommunityResultsListView As System.Windows.Controls.ListView
-    Friend WithEvents ShareWorkspaceLabel As System.Windows.Controls.Label
     Friend WithEvents Label1 As System.Windows.Controls.Label
     Friend WithEvents Label2 As System.Windows.Controls.Label
-    Friend WithEvents OnlineCommunityLabel As System.Windows.Controls.Label
-    Friend WithEvents ShowcaseLabel As System.Windows.Controls.Label
-    Friend WithEvents BetaFeedbackLabel As System.Windows.Controls.Label
-    Friend WithEvents ShareViewerLabel As System.Windows.Controls.Label
     Friend WithEvents Layer_1 As System.Windows.Controls.Canvas
     Friend WithEvents Label3 As System.Windows.Controls.Label
-    Friend WithEvents StatusBar1 As System.Windows.Controls.Primitives.StatusBar
-    Friend WithEvents ScaleSlider As System.Windows.Controls.Slider
-    Friend WithEvents chkDegradeGraphics As System.Windows.Controls.CheckBox
 End Class
 
 Public Class LibraryFolder

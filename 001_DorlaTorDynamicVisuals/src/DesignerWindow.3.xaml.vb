@@ -8,6 +8,7 @@ Imports DorlaTor.DynamicVisuals.Engines
 Imports System.Windows.Media
 Imports System.Windows.Markup
 Imports System.Windows.Input
+Imports ICommand = DorlaTor.DynamicVisuals.Viewer.ICommand
 Imports System.Windows
 Imports System.Windows.Media.Media3D
 
@@ -363,7 +364,7 @@ Partial Public Class DesignerWindow
             ' Move commands chain, so each line starts where the previous move ended. A thing at
             ' (100,50) with moves to (200,50) and then (200,150) draws 100,50→200,50 and
             ' 200,50→200,150. Location.Z is used as the canvas Y axis.
-            For Each command In IsSelectedEvent.Commands
+            For Each command As ICommand In IsSelectedEvent.Commands
               Select Case command.Name
                 Case MoveThingCommand.GetName
                   Dim thisMove = CType(command, MoveThingCommand)
@@ -527,7 +528,7 @@ Partial Public Class DesignerWindow
       ' executes the target event.
       For Each _event In thing.Events
         If _event.Commands.Count > 0 Then
-          For Each command In _event.Commands
+          For Each command As ICommand In _event.Commands
             If command.Name = ExecuteEventCommand.GetName Then
               Dim executeCommand As ExecuteEventCommand = CType(command, ExecuteEventCommand)
               If executeCommand.EventId = targetEventId Then
@@ -565,7 +566,7 @@ Partial Public Class DesignerWindow
     Dim result As Guid = Nothing
 
     If [event] IsNot Nothing Then
-      For Each command In [event].Commands
+      For Each command As ICommand In [event].Commands
         If command.Name = ExecuteEventCommand.GetName Then
           Dim executeEvent As ExecuteEventCommand = CType(command, ExecuteEventCommand)
           If executeEvent.EventId = targetEventId Then

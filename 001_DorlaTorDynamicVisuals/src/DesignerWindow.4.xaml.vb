@@ -385,7 +385,7 @@ Partial Public Class DesignerWindow
         End If
 
         If Not _Designer Is Nothing Then
-            Dim b As Color = _Designer.Application.Workspace.Environment.Landscape.Color
+            Dim b As Viewer.Color = _Designer.Application.Workspace.Environment.Landscape.Color
             DesignerCanvas.Background = New SolidColorBrush(System.Windows.Media.Color.FromArgb(b.A, b.R, b.G, b.B))
 
             If _Designer.Visuals.Count > 0 Then

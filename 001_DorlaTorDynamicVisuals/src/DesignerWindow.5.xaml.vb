@@ -4,6 +4,7 @@ Imports System.Windows.Controls
 Imports System.Windows.Media.Animation
 Imports System.Windows.Shapes
 Imports System.Windows.Input
+Imports ICommand = DorlaTor.DynamicVisuals.Viewer.ICommand
 
 Partial Public Class DesignerWindow
     Inherits Window

@@ -44,10 +44,10 @@ Partial Public Class DesignerWindow
         Dim dlg As RichColorDialog
         dlg = New RichColorDialog
         If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim color As Windows.Media.Color
+            Dim color As Viewer.Color
             Dim command As SetLandscapeColorApplicationCommand
             ' Color is a structure, so Nothing starts all four channels at zero. Each channel is
-            ' then copied from the dialog's color into the WPF Media.Color the command takes.
+            ' then copied from the dialog's color into the model Color the command takes.
             color = Nothing
             color.A = dlg.Color.A
             color.R = dlg.Color.R

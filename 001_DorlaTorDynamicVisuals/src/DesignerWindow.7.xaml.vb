@@ -73,10 +73,10 @@ Partial Public Class DesignerWindow
 
 #Region "------------------- Internet Communication --------------------"
 
-    Private Sub _CommunityService_Searched(ByVal sender As Object, ByVal results() As DorlaTor.DynamicVisuals.Services.ContentInfo) Handles _CommunityService.Searched
+    Private Sub _CommunityService_Searched(ByVal sender As Object, ByVal results() As Services.ContentInfo) Handles _CommunityService.Searched
         AddStatusBarMessage("Search results returned")
 
-        System.Array.Sort(results, New DorlaTor.DynamicVisuals.Services.ContentInfoNameComparer)
+        System.Array.Sort(results, New Services.ContentInfoNameComparer)
         CommunityResultsListView.Items.Clear()
         For Each result In results
             Dim itm As New ListViewItem With {.Padding = New Thickness(0, 0, 0, 8), .Tag = result}
@@ -345,7 +345,7 @@ Partial Public Class DesignerWindow
                     If Not doneMoving Then
                         If Not (point.X = _MouseDownX And point.Y = _MouseDownY) Then
                             Dim itm As IThing = _Application.Selection
-                            Dim movItm As New SetThingLocationApplicationCommand With {.ThingName = itm.Name, .Location = New DorlaTor.DynamicVisuals.Unit3D With {.X = itm.Location.X + (point.X - _MouseDownX), .Z = itm.Location.Z + (point.Y - _MouseDownY)}}
+                            Dim movItm As New SetThingLocationApplicationCommand With {.ThingName = itm.Name, .Location = New Unit3D With {.X = itm.Location.X + (point.X - _MouseDownX), .Z = itm.Location.Z + (point.Y - _MouseDownY)}}
                             Dim slct As New MakeSelectionApplicationCommand With {.Selection = itm}
                             _Application.ApplicationEngine.FireCommand(movItm)
                             _Application.ApplicationEngine.FireCommand(slct)

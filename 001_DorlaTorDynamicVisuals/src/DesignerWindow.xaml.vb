@@ -45,14 +45,9 @@ Partial Public Class DesignerWindow
     Private _ThingStateChangeButton As Button
 
     Friend WithEvents Grid1 As Grid
-    Friend WithEvents StandardMenu As Menu
     Friend WithEvents SideMenu As Menu
-    Friend WithEvents HelpMenuItem As MenuItem
-    Friend WithEvents ToolboxCategories As ComboBox
     Friend WithEvents RatingCanvas As Canvas
-    Friend WithEvents LeftSplitter As GridSplitter
     Friend WithEvents ScrollViewer1 As ScrollViewer
-    Friend WithEvents ViewBox1 As Viewbox
 
     Public Sub New()
         InitializeComponent()

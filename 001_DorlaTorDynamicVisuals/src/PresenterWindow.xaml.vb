@@ -115,7 +115,7 @@ Public Class PresenterWindow
                     End If
                 Next
             End If
-            Dim landscapeColor As System.Drawing.Color = _Presenter.Application.Workspace.Environment.Landscape.Color
+            Dim landscapeColor As Viewer.Color = _Presenter.Application.Workspace.Environment.Landscape.Color
             PresenterCanvas.Background = New SolidColorBrush(System.Windows.Media.Color.FromArgb(landscapeColor.A, landscapeColor.R, landscapeColor.G, landscapeColor.B))
         End If
         _NarrationTimer.Enabled = True
