@@ -38,10 +38,19 @@ Namespace Controls
         Inherits ListBox
     End Class
 
-    ''' <summary>A menu's items panel: a stack of items on the side given by Position.</summary>
+    ''' <summary>A menu's items panel: a row when docked at the top or bottom, else a column.</summary>
     Public Class ToolPanel
         Inherits StackPanel
+        Private _Position As Dock
         Public Property Position As Dock
+            Get
+                Return _Position
+            End Get
+            Set(ByVal value As Dock)
+                _Position = value
+                Orientation = If(value = Dock.Top OrElse value = Dock.Bottom, Orientation.Horizontal, Orientation.Vertical)
+            End Set
+        End Property
     End Class
 
 End Namespace
