@@ -101,6 +101,7 @@ Partial Public Class DesignerWindow
             End If
             stk.Children.Add(stk2)
             stk2.Children.Add(lblName)
+            AddHandler lblName.MouseDown, AddressOf ContentWebSiteLabel_MouseDown
             itm.Content = stk
 
             If result.Description IsNot Nothing Then
