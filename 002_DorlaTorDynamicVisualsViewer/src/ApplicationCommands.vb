@@ -44,8 +44,7 @@ Public Class SetLandscapeColorApplicationCommand
     Public Property CommandId As System.Guid Implements IApplicationCommand.CommandId
     Public Property Name As String = "SetLandscapeColor" Implements IApplicationCommand.Name
     ''' <summary>
-    ''' This Color type comes from System.Windows.Media, which is why that namespace is
-    ''' imported.
+    ''' The model's own Color structure, the type of the landscape's colour.
     ''' </summary>
     Public Property Color As Color
 End Class
