@@ -123,10 +123,10 @@ Public Class WorkspaceFileTests
         Public Event LibraryRetrieved(sender As Object, library As Library) Implements ICommunityService.LibraryRetrieved
         Public Event RetrievingContent(sender As Object, name As String) Implements ICommunityService.RetrievingContent
         Public Event WorkspaceRetrieved(sender As Object, workspace As Workspace) Implements ICommunityService.WorkspaceRetrieved
-        Public Event LibraryAdded(sender As Object, library As Library) Implements ICommunityService.LibraryAdded
+        Public Event LibraryAdded(sender As Object, library As Library, uploadId As Guid) Implements ICommunityService.LibraryAdded
         Public Event AddingLibrary(sender As Object, library As Library) Implements ICommunityService.AddingLibrary
         Public Event AddingWorkspace(sender As Object, worksapce As Workspace) Implements ICommunityService.AddingWorkspace
-        Public Event WorkspaceAdded(sender As Object, worksapce As Workspace) Implements ICommunityService.WorkspaceAdded
+        Public Event WorkspaceAdded(sender As Object, worksapce As Workspace, uploadId As Guid) Implements ICommunityService.WorkspaceAdded
         Public Event CommentMade(sender As Object, comment As ContentInfoComment) Implements ICommunityService.CommentMade
         Public Event Searching(sender As Object, query As String) Implements ICommunityService.Searching
         Public Event Searched(sender As Object, results() As ContentInfo) Implements ICommunityService.Searched
@@ -137,7 +137,7 @@ Public Class WorkspaceFileTests
         End Sub
         Public Sub AddLibrary(library As Library, tags() As String) Implements ICommunityService.AddLibrary
         End Sub
-        Public Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags() As String) Implements ICommunityService.AddWorkspace
+        Public Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags() As String, resourceEngine As IResourceEngine) Implements ICommunityService.AddWorkspace
         End Sub
         Public Sub MakeComment(comment As ContentInfoComment) Implements ICommunityService.MakeComment
         End Sub
