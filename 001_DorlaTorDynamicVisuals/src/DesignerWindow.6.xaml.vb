@@ -156,7 +156,7 @@ Partial Public Class DesignerWindow
                 ' edited command returns to its old slot.
                 insertCommand.InsertIndex = [when].Commands.IndexOf(command)
                 deleteCommand = New DeleteWhenCommandApplicationCommand
-                deleteCommand.CommandId = command.CommandId
+                deleteCommand.DeleteCommandId = command.CommandId
                 MsgBox(deleteCommand.Name)
                 _Application.ApplicationEngine.FireCommand(deleteCommand)
                 _Application.ApplicationEngine.FireCommand(insertCommand)
