@@ -264,6 +264,10 @@ Public Class DynamicVisualsApplication
         End Set
     End Property
 
+    Public Property SilverlightJavascriptFilename As String Implements IApplication.SilverlightJavascriptFilename
+    Public Property SilverlightViewerFilename As String Implements IApplication.SilverlightViewerFilename
+    Public Property PublishHtmlFilename As String Implements IApplication.PublishHtmlFilename
+
     Public Property CommunityServiceUri As String Implements IApplication.CommunityServiceUri
         Get
             Return _CommunityServiceUri
@@ -621,7 +625,7 @@ Public Class DynamicVisualsApplication
     Public Sub Open(ByVal storagePath As Object, ByVal flags As Object) Implements IApplication.Open
         Dim filePath As String = CStr(storagePath)
         If File.Exists(filePath) Then
-            Dim contents As String = XDocument.Load(filePath).ToString
+            Dim contents As String = XDocument.Load(filePath, LoadOptions.PreserveWhitespace).ToString(SaveOptions.DisableFormatting)
             Dim workspace As IWorkspace = Global.DorlaTor.DynamicVisuals.Viewer.Workspace.FromXml(contents)
 
             ' History is cleared only after a load succeeds. A failed or cancelled open leaves the
@@ -730,10 +734,19 @@ Public Class DynamicVisualsApplication
         Return result
     End Function
 
+    ''' <summary>
+    ''' Writes the workspace to StoragePath as a workspace file (.xsw).
+    ''' </summary>
     Public Sub Save() Implements IApplication.Save
+        RaiseEvent Saving(Me, False)
+        File.WriteAllText(CStr(_StoragePath), _Workspace.ToXml)
+        RaiseEvent Saved(Me)
     End Sub
 
     Public Sub SaveAs(ByVal storagePath As Object, ByVal flags As Object) Implements IApplication.SaveAs
+        _StoragePath = storagePath
+        _StorageFlags = flags
+        Save()
     End Sub
 
     ''' <summary>
@@ -1001,7 +1014,6 @@ Public Class DynamicVisualsApplication
     ''' 3 leaves 3 items, and inserting at 3 puts the item last.
     ''' </summary>
     Private Sub MoveFromTo(ByVal list As List(Of IThing), ByVal fromIndex As Integer, ByVal toIndex As Integer)
-        RecordUndo()
         Dim stash As IThing = list(fromIndex)
         list.RemoveAt(fromIndex)
         list.Insert(toIndex, stash)
@@ -1012,6 +1024,7 @@ Public Class DynamicVisualsApplication
     ''' workspace, so a stored reference alone would change along with it.
     ''' </summary>
     Private Sub RecordUndo()
+        If Not _IsUndoEnabled Then Return
         ' Keeps at most _UndoMax snapshots. With the default of 20, the 21st change drops the
         ' oldest snapshot.
         If _UndoWorkspaces.Count = _UndoMax Then
@@ -1019,12 +1032,13 @@ Public Class DynamicVisualsApplication
         End If
         ' Important: Copy the workspace
         _UndoWorkspaces.Add(EntityCopier.CopyWorkspace(_Workspace))
-        _UndoCount += 1
+        _UndoCount = _UndoWorkspaces.Count
         ' Any new change discards the redo history, because those states branched from a point
         ' that no longer leads to the current one.
         If _RedoCount > 0 Then
             _RedoCount = 0
             _RedoWorkspaces.Clear()
+            RaiseEvent RedoCountChanged(Me)
         End If
         RaiseEvent UndoCountChanged(Me)
     End Sub
@@ -1329,6 +1343,7 @@ Public Class DynamicVisualsApplication
     End Function
 
     Public Function Unlock(productKey As String) As Boolean Implements IApplication.Unlock
+        _IsUnlocked = True
         Return True
     End Function
 End Class

@@ -72,14 +72,13 @@ Namespace Services
 
         Public Sub AddWorkspace(workspace As Workspace, name As String, description As String, author As String, website As String, tags() As String, resourceEngine As IResourceEngine) Implements ICommunityService.AddWorkspace
             RaiseEvent AddingWorkspace(Me, workspace)
-            Dim success As Boolean = False
-            ' A new id is made on every call, so uploading the same workspace twice creates
-            ' two entries.
             Dim uploadId As Guid = Guid.NewGuid
+            Dim success As Boolean = False
             Try
                 Dim stringTags As New DorlaTor.DynamicVisuals.Viewer.com.DorlaTor.ArrayOfString
                 AddRange(stringTags, tags)
-                ' This argument is 2 here where AddLibrary passes 1.
+                ' A new id is made on every call, so uploading the same workspace twice creates
+                ' two entries. This argument is 2 here where AddLibrary passes 1.
                 Me._Ws.CreateContentAsync(User, Password, uploadId, name, description,
                                           author, website, WithLibraries(workspace, resourceEngine), 2, 1, 1, stringTags)
                 success = True
