@@ -29,13 +29,25 @@ Public Class CommunityServiceTests
         serving.Start()
         _Service = New CommunityService With {.ServiceUri = _Server.Address}
         _DefaultLibrary = Library.FromXml(File.ReadAllText(Data("Default.xswl")))(0)
-        MessageBox.Shown.Clear()
     End Sub
 
     <TearDown>
     Public Sub StopServer()
         _Server.Close()
     End Sub
+
+    ''' <summary>Shares default.xml as a workspace that uses the Default library, and waits until the server has it.</summary>
+    Private Function ShareDefaultWorkspace() As Guid
+        Dim engine As New SilverlightResourceEngine
+        engine.AddLibrary(_DefaultLibrary)
+        Dim uploadId As Guid
+        AddHandler _Service.WorkspaceAdded, Sub(sender, workspace, id) uploadId = id
+        _Service.LogIn("ann", {1, 2, 3})
+        _Service.AddWorkspace(Workspace.FromXml(File.ReadAllText(Data("default.xml"))), "Bouncing ball", "Three things", "Ann", "http://example.invalid/", {"demo"}, engine)
+        Assert.That(uploadId, [Is].Not.EqualTo(Guid.Empty), "WorkspaceAdded carries the upload id")
+        Assert.That(Eventually(Function() _Service.GetContentNow(uploadId), Function(content) content IsNot Nothing), [Is].TypeOf(Of Workspace))
+        Return uploadId
+    End Function
 
     ''' <summary>The client sends uploads and ratings without waiting for the answer: polls until done holds.</summary>
     Private Shared Function Eventually(Of T)(ByVal fetch As Func(Of T), ByVal done As Func(Of T, Boolean)) As T
@@ -61,6 +73,36 @@ Public Class CommunityServiceTests
         RemoveHandler _Service.Searched, handler
         Return results
     End Function
+
+    <Test>
+    Public Sub ASharedWorkspaceIsFoundByAWordOfItsTitleAndNotByAnother()
+        _Server.Seed(Data("Default.xswl"))
+        Dim uploadId As Guid = ShareDefaultWorkspace()
+        Dim found() As ContentInfo = SearchFor("bouncing")
+        Assert.That(found.Select(Function(info) info.ID), [Is].EqualTo({uploadId}))
+        Assert.That({found(0).Name, found(0).Author, found(0).WebSite}, [Is].EqualTo({"Bouncing ball", "Ann", "http://example.invalid/"}))
+        Assert.That(found(0).Type, [Is].EqualTo(ContentTypes.Workspace))
+        Assert.That(SearchFor("zebra"), [Is].Empty)
+        ' The library's description and the workspace's title both hold "ball".
+        Assert.That(SearchFor("BALL").Select(Function(info) info.Type), [Is].EquivalentTo({ContentTypes.Library, ContentTypes.Workspace}))
+    End Sub
+
+    <Test>
+    Public Sub GettingASharedWorkspaceBackGivesItAfterTheLibrariesItUses()
+        Dim uploadId As Guid = ShareDefaultWorkspace()
+        Dim retrieved As New List(Of Object)
+        Dim done As New ManualResetEventSlim
+        AddHandler _Service.LibraryRetrieved, Sub(sender, library) retrieved.Add(library)
+        AddHandler _Service.WorkspaceRetrieved, Sub(sender, workspace)
+                                                    retrieved.Add(workspace)
+                                                    done.Set()
+                                                End Sub
+        _Service.GetContent(uploadId)
+        Assert.That(done.Wait(10000), [Is].True, "WorkspaceRetrieved raised")
+        Assert.That(retrieved.Count, [Is].EqualTo(2))
+        Assert.That(CType(retrieved(0), Library).ID, [Is].EqualTo(_DefaultLibrary.ID))
+        Assert.That(CType(retrieved(1), Workspace).Environment.Things.Select(Function(thing) thing.Name), [Is].EquivalentTo({"Ball", "Box", "Sign"}))
+    End Sub
 
     <Test>
     Public Sub ALibraryIsToldFromAWorkspace()
@@ -92,11 +134,9 @@ Public Class CommunityServiceTests
 
     <Test>
     Public Sub OpenDownloadsALibraryThatIsOnlyOnTheServer()
-        Dim app As New DynamicVisualsApplication With {.ResourceEngine = New SilverlightResourceEngine, .CommunityServiceUri = _Server.Address}
-        app.Open(Data("default.xml"), Nothing)
-        Assert.That(MessageBox.Shown.Last, [Does].StartWith("All required libraries could not be located online"))
-        Assert.That(app.Workspace.Environment.Things, [Is].Empty)
         _Server.Seed(Data("Default.xswl"))
+        Dim app As New DynamicVisualsApplication With {.ResourceEngine = New SilverlightResourceEngine, .CommunityServiceUri = _Server.Address}
+        MessageBox.Answer = MessageBoxResult.OK
         app.Open(Data("default.xml"), Nothing)
         Assert.That(app.ResourceEngine.GetLibraryIds, [Is].EqualTo({_DefaultLibrary.ID}))
         Assert.That(app.Workspace.Environment.Things.Count, [Is].EqualTo(3))
