@@ -100,7 +100,7 @@ Namespace Services
                 Dim library As Libraries.Library = resourceEngine.GetLibrary(libraryId)
                 If library IsNot Nothing Then doc.Root.Add(library.ToXElement)
             Next
-            Return doc.ToString
+            Return doc.ToString(SaveOptions.DisableFormatting)
         End Function
 
         ''' <summary>
