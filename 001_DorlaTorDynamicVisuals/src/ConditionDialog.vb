@@ -53,7 +53,7 @@ Public Class ConditionDialog
                         End If
                         Dim theCondition As IsThingStateCondition = CType(_Condition, IsThingStateCondition)
 
-                        Dim theThing As IThing = EntityFinder.GetThing(_Application.Workspace, Things.Text)
+                        Dim theThing As IThing = EntityFinder.GetThing(_Application.Workspace, theCondition.ThingId)
                         States.Items.Clear()
                         If theCondition Is Nothing Then
                             MsgBox("LLL")
@@ -65,7 +65,6 @@ Public Class ConditionDialog
                             ' States.Text must be set after this line.
                             Things.Text = theThing.Name
                             States.Text = theCondition.State
-                            MsgBox(Things.Name & " " & theCondition.State)
                         End If
 
                 End Select
