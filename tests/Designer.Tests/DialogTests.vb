@@ -159,10 +159,12 @@ Public Class DialogTests
         Press(dialog, Sub()
                           Assert.That({Find(Of TextBox)(dialog, "ThingX").Text, Find(Of TextBox)(dialog, "ThingZ").Text}, [Is].EqualTo({"10", "20"}))
                           Find(Of TextBox)(dialog, "ThingZ").Text = "25"
-                          Find(Of CheckBox)(dialog, "chkMoveWaypoints").Checked = True
+                          ' The box opens ticked, and MoveWaypoints follows it.
+                          Assert.That(dialog.MoveWaypoints, [Is].True)
+                          Find(Of CheckBox)(dialog, "chkMoveWaypoints").Checked = False
                       End Sub)
         Assert.That({dialog.ThingLocation.X, dialog.ThingLocation.Z}, [Is].EqualTo({10, 25}))
-        Assert.That(dialog.MoveWaypoints, [Is].True)
+        Assert.That(dialog.MoveWaypoints, [Is].False)
     End Sub
 
     <Test>
