@@ -95,7 +95,7 @@ Namespace Services
         ''' it, added inside the root element, so that the upload plays without the user's libraries.
         ''' </summary>
         Private Shared Function WithLibraries(workspace As IWorkspace, resourceEngine As IResourceEngine) As String
-            Dim doc As XDocument = XDocument.Parse(workspace.ToXml)
+            Dim doc As XDocument = XDocument.Parse(workspace.ToXml, LoadOptions.PreserveWhitespace)
             For Each libraryId In workspace.Environment.Things.Select(Function(thing) thing.LibraryId).Distinct
                 Dim library As Libraries.Library = resourceEngine.GetLibrary(libraryId)
                 If library IsNot Nothing Then doc.Root.Add(library.ToXElement)
