@@ -160,16 +160,14 @@ Public Class CommandEngine
     Private Sub _DelayTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _DelayTimer.Tick
         If _DelayCommands.Count > 0 Then
             ' Example: a Delay of 250 becomes 150, then 50, then -50, and the command fires on
-            ' the third tick. The upper bound is fixed when the loop starts, while RemoveAt
-            ' and the commands fired here can change the list, hence the range check below.
-            For index As Integer = 0 To _DelayCommands.Count - 1
-                If index < _DelayCommands.Count Then
-                    Dim workCommand As ICommand = _DelayCommands(index)
+            ' the third tick. The loop runs over a copy, since removing and the commands fired
+            ' here change the list; a command that they cancelled is passed over.
+            For Each workCommand As ICommand In _DelayCommands.ToArray
+                If _DelayCommands.Contains(workCommand) Then
                     workCommand.Delay = workCommand.Delay - _DelayTimerInterval
-                    If _DelayCommands(index).Delay <= 0 Then
-                        Dim firingCommand As ICommand = _DelayCommands(index)
-                        _DelayCommands.RemoveAt(index)
-                        FireCommand(firingCommand)
+                    If workCommand.Delay <= 0 Then
+                        _DelayCommands.Remove(workCommand)
+                        FireCommand(workCommand)
                     End If
                 End If
             Next

@@ -1,7 +1,8 @@
 ' The viewer's start command, and the one short example of a host doing the Silverlight plug-in's
 ' part (see README): it passes the workspace to view as the page's "view" query value (none means
 ' default.xml beside the viewer), gives this thread a dispatcher, creates App and raises Startup,
-' pumps the dispatcher, passes clicks in and prints what the page shows.
+' pumps the dispatcher, passes clicks in and prints what the page shows (with the texts a visual
+' holds).
 '
 '   ViewerHost [workspace] [--wait SECONDS] [--click THING|background] [--choose EVENT] ...
 '
@@ -60,24 +61,32 @@ Public Module ViewerHost
         SynchronizationContext.SetSynchronizationContext(New DispatcherContext)
         _App = New App
         _App.RaiseStartup()
-        Return CType(_App.RootVisual, Page)
+        _Page = CType(_App.RootVisual, Page)
+        Return _Page
     End Function
 
     ''' <summary>
     ''' Runs the dispatcher (timers, downloads, queued work) for the given time. An exception that
-    ''' the page's code leaves unhandled goes to App's UnhandledException handler, as in the plug-in.
+    ''' the page's code leaves unhandled goes to App's UnhandledException handler, as in the plug-in
+    ''' (unwrapped where Mono's dispatcher wrapped it in a TargetInvocationException).
     ''' </summary>
     Public Sub Pump(ByVal seconds As Double)
-        Dim frame As New DispatcherFrame
+        Dim running As Boolean = True
+        Dim frame As DispatcherFrame = Nothing
         Dim timer As New DispatcherTimer With {.Interval = TimeSpan.FromSeconds(seconds)}
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
+                                   running = False
                                    frame.Continue = False
                                End Sub
         timer.Start()
-        While frame.Continue
+        While running
+            ' Mono's dispatcher keeps a frame that an exception left as running, so each push
+            ' takes a new one.
+            frame = New DispatcherFrame
             Try
                 Dispatcher.PushFrame(frame)
+            Catch ex As Reflection.TargetInvocationException When _App.RaiseUnhandledException(ex.InnerException)
             Catch ex As Exception When _App.RaiseUnhandledException(ex)
             End Try
         End While
@@ -131,8 +140,9 @@ Public Module ViewerHost
         For Each child As UIElement In canvas.Children
             Dim thing As IThing = FindThing(CType(child, FrameworkElement).Tag)
             If thing IsNot Nothing Then
-                Console.WriteLine(String.Format(CultureInfo.InvariantCulture, "  {0} [{1}] Left={2:0.##} Top={3:0.##}",
-                                                thing.Name, thing.State, Canvas.GetLeft(child), Canvas.GetTop(child)))
+                Dim texts As IEnumerable(Of String) = CType(child, Canvas).Children.OfType(Of TextBlock).Select(Function(t) "  & t.Text & ")
+                Console.WriteLine(String.Format(CultureInfo.InvariantCulture, "  {0} [{1}] Left={2:0.##} Top={3:0.##}{4}",
+                                                thing.Name, thing.State, Canvas.GetLeft(child), Canvas.GetTop(child), String.Concat(texts)))
             End If
         Next
         Console.WriteLine("  narration: " & CType(_Page.FindName("NarrationBox"), TextBlock).Text)

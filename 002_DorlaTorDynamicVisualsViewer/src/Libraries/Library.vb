@@ -42,11 +42,17 @@ Namespace Libraries
 
         ''' <summary>
         ''' Every library element in the document, whether the document is a library file or a
-        ''' workspace that embeds its libraries. An empty array when there is none.
+        ''' workspace that embeds its libraries. An empty array when there is none or the document
+        ''' does not parse (Workspace.FromXml reports that one as corrupted).
         ''' </summary>
         Public Shared Function FromXml(ByVal xml As String) As Library()
             Dim result As New List(Of Library)
-            Dim doc As XDocument = XDocument.Load(XmlReader.Create(New StringReader(xml)))
+            Dim doc As XDocument
+            Try
+                doc = XDocument.Load(XmlReader.Create(New StringReader(xml)))
+            Catch ex As XmlException
+                Return result.ToArray
+            End Try
             For Each libraryElement As XElement In doc.Descendants(ElementName)
                 Dim newLibrary As New Library With {
                     .ID = New Guid(libraryElement.Attribute("ID").Value),
