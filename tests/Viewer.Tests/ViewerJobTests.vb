@@ -210,3 +210,65 @@ Public Class ViewerJobTests
     End Sub
 
 End Class
+
+''' <summary>The rules the jobs rest on, through the application's own engines.</summary>
+<TestFixture>
+Public Class CommandRuleTests
+
+    Private _Fired As List(Of ICommand)
+
+    Private Function Application(ByVal things As String, Optional ByVal rules As String = "") As IApplication
+        Dim app As IApplication = New DynamicVisualsApplication With {.Workspace = Workspace.FromXml(WorkspaceXml(things, rules))}
+        _Fired = New List(Of ICommand)
+        AddHandler app.CommandEngine.CommandFired, Sub(command) _Fired.Add(command)
+        Return app
+    End Function
+
+    <Test>
+    Public Sub QueuedCommandsCountDownOnCopiesAndFireInOrder()
+        Dim app As IApplication = Application(ThingXml(1, "A", 0, 0, ""))
+        Dim scripted() As ICommand = {100, 200, 200, 250}.Select(Function(delay, i) CType(New NarrateCommand With {.Text = "n" & i, .Duration = 1000, .Delay = delay}, ICommand)).ToArray
+        For Each command As ICommand In scripted
+            app.CommandEngine.FireCommand(command)
+        Next
+        Assert.That(_Fired, [Is].Empty)
+        Host.Pump(0.45)
+        Assert.That(_Fired.Select(Function(c) CType(c, NarrateCommand).Text), [Is].EqualTo({"n0", "n1", "n2", "n3"}))
+        Assert.That(_Fired.Select(Function(c) c.Delay), [Is].EqualTo({0, 0, 0, -50}))
+        Assert.That(scripted.Select(Function(c) c.Delay), [Is].EqualTo({100, 200, 200, 250}))
+    End Sub
+
+    <Test>
+    Public Sub AnEventCancelsItsThingsMovesAndLeavesOtherQueuedCommands()
+        Dim app As IApplication = Application(ThingXml(1, "A", 0, 0, EventXml("Stop")) & ThingXml(2, "B", 0, 0, ""))
+        Dim a As IThing = app.Workspace.Environment.Things(0), b As IThing = app.Workspace.Environment.Things(1)
+        Dim point As New Unit3D With {.X = 100}
+        For Each command As ICommand In {New MoveThingCommand With {.ThingId = a.ThingId, .Duration = 1000, .Point = point},
+                                         New MoveThingCommand With {.ThingId = a.ThingId, .Duration = 1000, .Point = point, .Delay = 200},
+                                         New SetStateCommand With {.ThingId = a.ThingId, .State = "On", .Delay = 200},
+                                         New MoveThingCommand With {.ThingId = b.ThingId, .Duration = 1000, .Point = point, .Delay = 200},
+                                         New NarrateCommand With {.Text = "n", .Duration = 1000, .Delay = 200}}
+            app.CommandEngine.FireCommand(command)
+        Next
+        app.CommandEngine.FireCommand(New ExecuteEventCommand With {.ThingId = a.ThingId, .EventId = a.Events(0).EventId})
+        Assert.That(app.MovementEngine.Movements, [Is].Empty)
+        Host.Pump(0.35)
+        Assert.That(_Fired.Select(Function(c) c.Name), [Is].EqualTo({"MoveThing", "ExecuteEvent", "SetState", "MoveThing", "Narrate"}))
+        Assert.That(app.MovementEngine.Movements.Single.ThingId, [Is].EqualTo(b.ThingId))
+        Assert.That(a.Location.X, [Is].EqualTo(0))
+    End Sub
+
+    <Test>
+    Public Sub SetStateTakesOnlyTheThingsStatesAndRunsOnlyRulesOnThatThing()
+        Dim app As IApplication = Application(ThingXml(1, "A", 0, 0, "") & ThingXml(2, "B", 0, 0, ""), RuleXml(2, "Off", NarrateXml("b off", 1000)))
+        Dim a As IThing = app.Workspace.Environment.Things(0), b As IThing = app.Workspace.Environment.Things(1)
+        app.CommandEngine.FireCommand(New SetStateCommand With {.ThingId = a.ThingId, .State = "Blue"})
+        Assert.That({a.State, _Fired.Count.ToString}, [Is].EqualTo({"Off", "0"}))
+        app.CommandEngine.FireCommand(New SetStateCommand With {.ThingId = a.ThingId, .State = "On"})
+        Assert.That(a.State, [Is].EqualTo("On"))
+        Assert.That(app.NarrationEngine.Narrations, [Is].Empty, "the rule names B, which is Off, but A changed")
+        app.CommandEngine.FireCommand(New SetStateCommand With {.ThingId = b.ThingId, .State = "Off"})
+        Assert.That(app.NarrationEngine.Narrations.Select(Function(n) n.Text), [Is].EqualTo({"b off"}))
+    End Sub
+
+End Class
