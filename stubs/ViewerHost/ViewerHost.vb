@@ -140,7 +140,7 @@ Public Module ViewerHost
         For Each child As UIElement In canvas.Children
             Dim thing As IThing = FindThing(CType(child, FrameworkElement).Tag)
             If thing IsNot Nothing Then
-                Dim texts As IEnumerable(Of String) = CType(child, Canvas).Children.OfType(Of TextBlock).Select(Function(t) "  & t.Text & ")
+                Dim texts As IEnumerable(Of String) = CType(child, Canvas).Children.OfType(Of TextBlock).Select(Function(t) " """ & t.Text & """")
                 Console.WriteLine(String.Format(CultureInfo.InvariantCulture, "  {0} [{1}] Left={2:0.##} Top={3:0.##}{4}",
                                                 thing.Name, thing.State, Canvas.GetLeft(child), Canvas.GetTop(child), String.Concat(texts)))
             End If
