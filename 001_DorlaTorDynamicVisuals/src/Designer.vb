@@ -85,7 +85,11 @@ Public Class Designer
         RaiseEvent VisualAdded(Me, visual)
     End Sub
 
-    Private Sub _Application_WorkspaceChanged(ByVal application As IApplication) Handles _Application.CreatedNewWorkspace
+    ''' <summary>
+    ''' A new workspace or a deleted thing: the visuals are rebuilt, and Updated has the window redraw
+    ''' the canvas without the thing.
+    ''' </summary>
+    Private Sub _Application_WorkspaceChanged(ByVal application As IApplication) Handles _Application.CreatedNewWorkspace, _Application.DeletedThing, _Application.DeletedSelection
         RefreshVisuals()
     End Sub
 
