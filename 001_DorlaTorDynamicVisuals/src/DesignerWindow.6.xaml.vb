@@ -530,6 +530,7 @@ Partial Public Class DesignerWindow
 
                 tvi = New Windows.Controls.TreeViewItem
                 tvi.Header = "Is " & t.State
+                tvi.Tag = t.State
                 Dim stateItem As Windows.Controls.TreeViewItem
 
                 stateItem = tvi
