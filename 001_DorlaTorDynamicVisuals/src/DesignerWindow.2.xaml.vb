@@ -268,6 +268,7 @@ Partial Public Class DesignerWindow
 
     Private Sub InitializeDesigner()
         _Designer = New Designer With {.Application = _Application, .Toolbox = _Toolbox}
+        _Designer.InitializeView()
 
     End Sub
 
