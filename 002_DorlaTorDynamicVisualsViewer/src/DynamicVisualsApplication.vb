@@ -603,6 +603,8 @@ Public Class DynamicVisualsApplication
         _UndoWorkspaces.Clear()
         _RedoCount = 0
         _RedoWorkspaces.Clear()
+        RaiseEvent UndoCountChanged(Me)
+        RaiseEvent RedoCountChanged(Me)
         _Workspace = New Workspace() With {.WorkspaceId = System.Guid.NewGuid, .Environment = New Environment()}
         ' Only an object whose exact type is NewLandscapeArgs is used. Any other flags object gets
         ' the default landscape.
@@ -635,6 +637,8 @@ Public Class DynamicVisualsApplication
                 _UndoWorkspaces.Clear()
                 _RedoCount = 0
                 _RedoWorkspaces.Clear()
+                RaiseEvent UndoCountChanged(Me)
+                RaiseEvent RedoCountChanged(Me)
                 ' The Opened event is raised before the engines are rebuilt.
                 _Workspace = workspace
                 RaiseEvent Opened(Me, False)
@@ -674,6 +678,8 @@ Public Class DynamicVisualsApplication
                             _UndoWorkspaces.Clear()
                             _RedoCount = 0
                             _RedoWorkspaces.Clear()
+                            RaiseEvent UndoCountChanged(Me)
+                            RaiseEvent RedoCountChanged(Me)
                             Exit Select
                         Else
                             MessageBox.Show("All required libraries could not be located online. The file can not be opened.")

@@ -229,6 +229,11 @@ Public Class UndoRedoTests
         AddThing("E", "S")
         App.Undo()
         Assert.That(Things.Select(Function(t) t.Name), [Is].EqualTo({"A", "B"}))
+
+        ' A new workspace drops the history, and the toolbar's Undo and Redo follow the counts.
+        raised.Clear()
+        Fire(New NewWorkspaceApplicationCommand)
+        Assert.That(raised, [Is].EqualTo({"undo 0", "redo 0"}))
     End Sub
 
 End Class
