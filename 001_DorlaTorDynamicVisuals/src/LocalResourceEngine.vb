@@ -41,7 +41,11 @@ Public Class LocalResourceEngine
         End If
     End Sub
 
+    ''' <summary>
+    ''' The folder keeps one file per library ID, so a library added again replaces the one held.
+    ''' </summary>
     Public Sub AddLibrary(ByVal library As Library) Implements IResourceEngine.AddLibrary
+        _Libraries.RemoveAll(Function(held) held.ID = library.ID)
         _Libraries.Add(library)
         If _RootFolder <> "" Then
             Directory.CreateDirectory(_RootFolder)
