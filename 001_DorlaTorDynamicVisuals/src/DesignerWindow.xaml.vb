@@ -65,9 +65,9 @@ Partial Public Class DesignerWindow
 
             For Each xLocation As UpdateUiLocation In _UpdateUiLocations
                 Canvas.SetLeft(xLocation.Canvas, xLocation.X - (xLocation.Canvas.Width / 2))
-                ' Both offsets use half the canvas width, so X=100 and Width=40 give Left=80, and
-                ' the same half-width comes off Y.
-                Canvas.SetTop(xLocation.Canvas, xLocation.Y - (xLocation.Canvas.Width / 2))
+                ' The visual is centred on the location: X=100 and Width=40 give Left=80, and half
+                ' the height comes off Y.
+                Canvas.SetTop(xLocation.Canvas, xLocation.Y - (xLocation.Canvas.Height / 2))
                 xDoneLocations.Add(xLocation)
             Next
 
