@@ -45,8 +45,8 @@ Public Module ViewerHost
         For Each [step] In steps
             Select Case [step].Key
                 Case "--wait" : Pump(Double.Parse([step].Value, CultureInfo.InvariantCulture))
-                Case "--click" : Click([step].Value)
-                Case "--choose" : Choose([step].Value)
+                Case "--click" : Dispatch(Sub() Click([step].Value))
+                Case "--choose" : Dispatch(Sub() Choose([step].Value))
             End Select
             Print()
         Next
@@ -91,6 +91,15 @@ Public Module ViewerHost
             End Try
         End While
         _Elapsed += seconds
+    End Sub
+
+    ''' <summary>
+    ''' Hands input to the page from the dispatcher's loop, as the plug-in does, so that an exception
+    ''' its handlers leave unhandled takes the path that Pump gives dispatcher work.
+    ''' </summary>
+    Private Sub Dispatch(ByVal input As Action)
+        Dispatcher.CurrentDispatcher.BeginInvoke(DispatcherPriority.Input, input)
+        Pump(0)
     End Sub
 
     Private Function PresenterCanvas() As Canvas
