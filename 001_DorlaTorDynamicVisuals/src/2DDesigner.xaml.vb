@@ -369,7 +369,7 @@ Partial Public Class DesignerWindow
 
                                             Dim _Pixel As System.Drawing.Color = _Source.GetPixel(_X, _Y)
 
-                                            Dim _PixelColor As String = "#" & Hex(_Pixel.ToArgb)
+                                            Dim _PixelColor As String = System.Drawing.ColorTranslator.ToHtml(_Pixel)
 
                                             If _PixelColor <> _MostUsedColor Then
 

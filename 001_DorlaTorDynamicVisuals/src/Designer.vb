@@ -86,10 +86,10 @@ Public Class Designer
     End Sub
 
     ''' <summary>
-    ''' A new workspace or a deleted thing: the visuals are rebuilt, and Updated has the window redraw
-    ''' the canvas without the thing.
+    ''' A new workspace, a deleted thing or a new arrangement: the visuals are rebuilt in the things'
+    ''' order, and Updated has the window redraw the canvas from them.
     ''' </summary>
-    Private Sub _Application_WorkspaceChanged(ByVal application As IApplication) Handles _Application.CreatedNewWorkspace, _Application.DeletedThing, _Application.DeletedSelection
+    Private Sub _Application_WorkspaceChanged(ByVal application As IApplication) Handles _Application.CreatedNewWorkspace, _Application.DeletedThing, _Application.DeletedSelection, _Application.ArrangementChanged
         RefreshVisuals()
     End Sub
 

@@ -202,9 +202,10 @@ Partial Public Class DesignerWindow
                     If Not destination.EndsWith("\") Then
                         destination += "\"
                     End If
-                    ' File.Copy without the overwrite flag throws if a file of the same name is
-                    ' already in the library folder.
-                    System.IO.File.Copy(Environment.GetCommandLineArgs(1), destination & fileName)
+                    ' On a first start the library folder is not there yet, and a library added
+                    ' before is replaced by the one given.
+                    System.IO.Directory.CreateDirectory(destination)
+                    System.IO.File.Copy(Environment.GetCommandLineArgs(1), destination & fileName, True)
                     MsgBox("The library has been added to the toolbox.", MsgBoxStyle.OkOnly)
                 End If
             End If

@@ -504,10 +504,10 @@ Partial Public Class DesignerWindow
 
       Dim dialog As New CommandDialog With {.Application = _Application, .Command = newExecuteCommand}
 
-      ' On OK the placeholder is deleted by its id and the dialog's command is inserted with the
-      ' triggered thing's and event's ids. On cancel the placeholder remains in the first event.
+      ' On OK the placeholder is deleted by its id and the dialog's command goes where it was, in
+      ' the selected thing's first event. On cancel the placeholder remains there.
       If dialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-        insertCommand = New InsertCommandApplicationCommand With {.Command = dialog.Command, .ThingId = triggeredThing.ThingId, .EventId = triggerEvent.EventId}
+        insertCommand = New InsertCommandApplicationCommand With {.Command = dialog.Command, .ThingId = parentThing.ThingId, .EventId = parentThing.Events(0).EventId}
         deleteCommand = New DeleteCommandApplicationCommand With {.DeleteCommandId = insertCommandId}
 
         _Application.ApplicationEngine.FireCommand(deleteCommand)

@@ -413,6 +413,8 @@ Partial Public Class DesignerWindow
                         s.Close()
                     End If
                     t.Tag = box
+                    RemoveHandler t.LocationChanged, AddressOf ThingLocation_Changed
+                    RemoveHandler t.StateChanged, AddressOf ThingState_Changed
                     AddHandler t.LocationChanged, AddressOf ThingLocation_Changed
                     AddHandler t.StateChanged, AddressOf ThingState_Changed
 

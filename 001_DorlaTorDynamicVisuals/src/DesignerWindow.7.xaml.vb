@@ -82,7 +82,7 @@ Partial Public Class DesignerWindow
             Dim itm As New ListViewItem With {.Padding = New Thickness(0, 0, 0, 8), .Tag = result}
             Dim stk As New StackPanel With {.Orientation = Orientation.Horizontal}
             Dim stk2 As New StackPanel With {.Margin = New Thickness(0)}
-            Dim lblName As New Label With {.Content = result.Name, .FontWeight = FontWeights.Bold, .Cursor = Cursors.Hand, .Padding = New Thickness(0), .Margin = New Thickness(0), .ToolTip = result.Description & System.Environment.NewLine & result.WebSite}
+            Dim lblName As New Label With {.Content = result.Name, .FontWeight = FontWeights.Bold, .Cursor = Cursors.Hand, .Padding = New Thickness(0), .Margin = New Thickness(0), .ToolTip = result.Description & System.Environment.NewLine & result.WebSite, .Tag = itm}
             Dim lblDescription As New Label With {.Content = result.Description, .Padding = New Thickness(0), .FontSize = 10, .Margin = New Thickness(0)}
             Dim avrgRatingText As String = "Unrated"
             If result.AvgRating > 0 And result.AvgRating <= 1 Then avrgRatingText = "Poor"
@@ -165,6 +165,8 @@ Partial Public Class DesignerWindow
     End Sub
 
     Private Sub ContentWebSiteLabel_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs)
+        ' The label's MouseDown comes before the list selects its row, so the row is selected here.
+        CommunityResultsListView.SelectedItem = CType(sender, Label).Tag
         If CommunityResultsListView.SelectedItem IsNot Nothing Then
             Dim cntInfo As ContentInfo = CType(CommunityResultsListView.SelectedItem, ListViewItem).Tag
             Dim webSiteUri As System.Uri = Nothing
@@ -221,8 +223,9 @@ Partial Public Class DesignerWindow
             End If
             itm.Tag = cnva
             If cnva IsNot Nothing Then
-                cnva.SetValue(Canvas.LeftProperty, itm.Location.X)
-                cnva.SetValue(Canvas.TopProperty, itm.Location.Z)
+                cnva.Tag = visual
+                cnva.SetValue(Canvas.LeftProperty, itm.Location.X - cnva.Width / 2)
+                cnva.SetValue(Canvas.TopProperty, itm.Location.Z - cnva.Height / 2)
                 AddHandler cnva.MouseDown, AddressOf Visual_MouseDown
                 AddHandler cnva.MouseUp, AddressOf Visual_MouseUp
                 DesignerCanvas.Children.Add(cnva)
