@@ -784,7 +784,7 @@ Partial Public Class DesignerWindow
 
     End Sub
 
-    Private Sub _Application_Saving(ByVal application As IApplication, ByVal isCanceled As Boolean) Handles _Application.Saving
+    Private Sub _Application_Saving(ByVal application As IApplication, ByRef isCanceled As Boolean) Handles _Application.Saving
 
         AddStatusBarMessage("Saving")
 

@@ -93,7 +93,7 @@ Public Class ApplicationEngine
             Case "SetWayPointLocation"
                 Application.SetWayPointLocation(CType(command, SetWayPointLocationApplicationCommand).WayPointCommandId, CType(command, SetWayPointLocationApplicationCommand).Location)
             Case "NewWorkspace"
-                Application.NewWorkspace(Nothing)
+                Application.NewWorkspace(CType(command, NewWorkspaceApplicationCommand).Flags)
             Case "SetLandscapeColor"
                 Application.SetLandscapeColor(CType(command, SetLandscapeColorApplicationCommand).Color)
             Case "InsertWhen"

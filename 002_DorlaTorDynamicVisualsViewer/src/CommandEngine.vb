@@ -62,7 +62,7 @@ Public Class CommandEngine
     Private Function GetUrl(ByVal text As String)
         Dim urlFound As String = ""
         If text IsNot Nothing Then
-            Dim start As Integer = text.IndexOf("http://")
+            Dim start As Integer = text.IndexOf("http://", StringComparison.OrdinalIgnoreCase)
             Dim txtEnd As Integer = text.IndexOf(" ", start)
             If txtEnd < 0 Then txtEnd = text.Length
             Dim count As Integer = txtEnd - start

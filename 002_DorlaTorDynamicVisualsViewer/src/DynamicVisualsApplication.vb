@@ -16,67 +16,67 @@ Public Class DynamicVisualsApplication
 
     Public Event AddedLibrary(ByVal sender As IApplication, ByVal library As libraries.Library) Implements IApplication.AddedLibrary
     Public Event SettedWayPointLocation(sender As IApplication) Implements IApplication.SettedWayPointLocation
-    Public Event SettingWayPointLocation(sender As IApplication, cancel As Boolean) Implements IApplication.SettingWayPointLocation
+    Public Event SettingWayPointLocation(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.SettingWayPointLocation
     Public Event ClipboardCopied(ByVal sender As IApplication) Implements IApplication.ClipboardCopied
-    Public Event ClipboardCopying(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.ClipboardCopying
+    Public Event ClipboardCopying(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.ClipboardCopying
     Public Event ClipboardCutted(ByVal sender As IApplication) Implements IApplication.ClipboardCutted
-    Public Event ClipboardCutting(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.ClipboardCutting
+    Public Event ClipboardCutting(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.ClipboardCutting
     Public Event ClipboardPasted(ByVal sender As IApplication) Implements IApplication.ClipboardPasted
-    Public Event ClipboardPasting(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.ClipboardPasting
+    Public Event ClipboardPasting(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.ClipboardPasting
     Public Event CreatedNewWorkspace(ByVal sender As IApplication) Implements IApplication.CreatedNewWorkspace
-    Public Event CreatingNewWorkspace(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.CreatingNewWorkspace
+    Public Event CreatingNewWorkspace(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.CreatingNewWorkspace
     Public Event DeletedCommand(ByVal sender As IApplication) Implements IApplication.DeletedCommand
     Public Event DeletedEvent(ByVal sender As IApplication) Implements IApplication.DeletedEvent
     Public Event DeletedSelection(ByVal sender As IApplication) Implements IApplication.DeletedSelection
     Public Event DeletedState(ByVal sender As IApplication) Implements IApplication.DeletedState
     Public Event DeletedThing(ByVal sender As IApplication) Implements IApplication.DeletedThing
-    Public Event DeletingCommand(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.DeletingCommand
-    Public Event DeletingEvent(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.DeletingEvent
-    Public Event DeletingSelection(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.DeletingSelection
-    Public Event DeletingState(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.DeletingState
-    Public Event DeletingThing(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.DeletingThing
+    Public Event DeletingCommand(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingCommand
+    Public Event DeletingEvent(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingEvent
+    Public Event DeletingSelection(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingSelection
+    Public Event DeletingState(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingState
+    Public Event DeletingThing(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingThing
     Public Event InsertedCommand(ByVal sender As IApplication, ByVal command As ICommand) Implements IApplication.InsertedCommand
     Public Event InsertedEvent(ByVal sender As IApplication, ByVal [event] As IEvent) Implements IApplication.InsertedEvent
     Public Event InsertedState(ByVal sender As IApplication, state As String) Implements IApplication.InsertedState
     Public Event InsertedThing(ByVal sender As IApplication, ByVal thing As IThing) Implements IApplication.InsertedThing
-    Public Event InsertingCommand(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.InsertingCommand
-    Public Event InsertingEvent(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.InsertingEvent
-    Public Event InsertingState(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.InsertingState
-    Public Event InsertingThing(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.InsertingThing
+    Public Event InsertingCommand(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.InsertingCommand
+    Public Event InsertingEvent(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.InsertingEvent
+    Public Event InsertingState(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.InsertingState
+    Public Event InsertingThing(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.InsertingThing
     Public Event MadeSelection(ByVal sender As IApplication) Implements IApplication.MadeSelection
-    Public Event MakingSelection(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.MakingSelection
+    Public Event MakingSelection(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.MakingSelection
     Public Event MadeSubSelection(ByVal sender As IApplication) Implements IApplication.MadeSubSelection
-    Public Event MakingSubSelection(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.MakingSubSelection
+    Public Event MakingSubSelection(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.MakingSubSelection
     Public Event MadeSubSubSelection(ByVal sender As IApplication) Implements IApplication.MadeSubSubSelection
-    Public Event MakingSubSubSelection(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.MakingSubSubSelection
+    Public Event MakingSubSubSelection(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.MakingSubSubSelection
     Public Event Opened(ByVal sender As IApplication, ByVal requestedMissingLibraries As Boolean) Implements IApplication.Opened
-    Public Event Opening(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.Opening
+    Public Event Opening(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.Opening
     Public Event Saved(ByVal sender As IApplication) Implements IApplication.Saved
-    Public Event Saving(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.Saving
+    Public Event Saving(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.Saving
     Public Event SettedThingLocation(ByVal sender As IApplication) Implements IApplication.SettedThingLocation
-    Public Event SettingThingLocation(ByVal sender As IApplication, ByVal cancel As Boolean) Implements IApplication.SettingThingLocation
+    Public Event SettingThingLocation(ByVal sender As IApplication, ByRef cancel As Boolean) Implements IApplication.SettingThingLocation
     Public Event SettedState(sender As IApplication) Implements IApplication.SettedState
-    Public Event SettingState(sender As IApplication, cancel As Boolean) Implements IApplication.SettingState
+    Public Event SettingState(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.SettingState
     Public Event SettedLandscapeColor(sender As IApplication) Implements IApplication.SettedLandscapeColor
-    Public Event SettingLandscapeColor(sender As IApplication, cancel As Boolean) Implements IApplication.SettingLandscapeColor
+    Public Event SettingLandscapeColor(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.SettingLandscapeColor
     Public Event InsertedWhen(sender As IApplication) Implements IApplication.InsertedWhen
-    Public Event InsertingWhen(sender As IApplication, cancel As Boolean) Implements IApplication.InsertingWhen
+    Public Event InsertingWhen(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.InsertingWhen
     Public Event DeletedCondition(sender As IApplication) Implements IApplication.DeletedCondition
-    Public Event DeletingCondition(sender As IApplication, cancel As Boolean) Implements IApplication.DeletingCondition
+    Public Event DeletingCondition(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingCondition
     Public Event DeletedWhen(sender As IApplication) Implements IApplication.DeletedWhen
-    Public Event DeletingWhen(sender As IApplication, cancel As Boolean) Implements IApplication.DeletingWhen
+    Public Event DeletingWhen(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingWhen
     Public Event InsertedCondition(sender As IApplication) Implements IApplication.InsertedCondition
-    Public Event InsertingCondition(sender As IApplication, cancel As Boolean) Implements IApplication.InsertingCondition
+    Public Event InsertingCondition(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.InsertingCondition
     Public Event DeletedWhenCommand(sender As IApplication) Implements IApplication.DeletedWhenCommand
-    Public Event DeletingWhenCommand(sender As IApplication, cancel As Boolean) Implements IApplication.DeletingWhenCommand
+    Public Event DeletingWhenCommand(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.DeletingWhenCommand
     Public Event InsertedWhenCommand(sender As IApplication, command As ICommand) Implements IApplication.InsertedWhenCommand
-    Public Event InsertingWhenCommand(sender As IApplication, cancel As Boolean) Implements IApplication.InsertingWhenCommand
+    Public Event InsertingWhenCommand(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.InsertingWhenCommand
     Public Event RenamedThing(sender As IApplication) Implements IApplication.RenamedThing
-    Public Event RenamingThing(sender As IApplication, cancel As Boolean) Implements IApplication.RenamingThing
+    Public Event RenamingThing(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.RenamingThing
     Public Event RenamedEvent(sender As IApplication) Implements IApplication.RenamedEvent
-    Public Event RenamingEvent(sender As IApplication, cancel As Boolean) Implements IApplication.RenamingEvent
+    Public Event RenamingEvent(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.RenamingEvent
     Public Event ArrangementChanged(sender As IApplication) Implements IApplication.ArrangementChanged
-    Public Event ArrangementChanging(sender As IApplication, cancel As Boolean) Implements IApplication.ArrangementChanging
+    Public Event ArrangementChanging(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.ArrangementChanging
     Public Event LibraryRequired(sender As IApplication, acquiredLibrary As Boolean) Implements IApplication.LibraryRequired
     Public Event OpenedCommunityWorkspace(sender As IApplication, workspace As IWorkspace) Implements IApplication.OpenedCommunityWorkspace
     Public Event RedoCountChanged(sender As IApplication) Implements IApplication.RedoCountChanged
@@ -341,7 +341,9 @@ Public Class DynamicVisualsApplication
     ''' events stops at the first event that held a match.
     ''' </summary>
     Public Sub DeleteCommand(ByVal commandId As System.Guid) Implements IApplication.DeleteCommand
-        RaiseEvent DeletingCommand(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingCommand(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Workspace.Environment.Things.Count > 0 Then
             For Each thing In _Workspace.Environment.Things
@@ -376,7 +378,9 @@ Public Class DynamicVisualsApplication
     ''' thing that held it.
     ''' </summary>
     Public Sub DeleteEvent(ByVal eventId As System.Guid) Implements IApplication.DeleteEvent
-        RaiseEvent DeletingEvent(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingEvent(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Workspace.Environment.Things.Count > 0 Then
             For Each thing In _Workspace.Environment.Things
@@ -404,7 +408,9 @@ Public Class DynamicVisualsApplication
     ''' cleared here.
     ''' </summary>
     Public Sub DeleteSelection() Implements IApplication.DeleteSelection
-        RaiseEvent DeletingSelection(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingSelection(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Selection IsNot Nothing Then
             ' Matching is on the exact runtime type name, so subclasses of Thing or Event fall
@@ -454,7 +460,9 @@ Public Class DynamicVisualsApplication
     ''' string and does nothing if the string is absent.
     ''' </summary>
     Public Sub DeleteState(ByVal thingName As String, ByVal state As String) Implements IApplication.DeleteState
-        RaiseEvent DeletingState(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingState(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         Dim theThing As IThing = EntityFinder.GetThing(_Workspace, thingName)
         If theThing IsNot Nothing Then
@@ -466,7 +474,9 @@ Public Class DynamicVisualsApplication
     End Sub
 
     Public Sub DeleteThing(ByVal thingId As System.Guid) Implements IApplication.DeleteThing
-        RaiseEvent DeletingThing(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingThing(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         Dim theThing As IThing = Nothing
         ' If the thing being deleted is the current selection, the selection is cleared first
@@ -498,7 +508,9 @@ Public Class DynamicVisualsApplication
     ''' if it is negative or greater than Count.
     ''' </summary>
     Public Sub InsertCommand(ByVal command As ICommand, ByVal thingId As System.Guid, ByVal eventId As System.Guid, ByVal insertIndex As Integer) Implements IApplication.InsertCommand
-        RaiseEvent InsertingCommand(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent InsertingCommand(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         Dim theEvent As IEvent = EntityFinder.GetEvent(_Workspace, thingId, eventId)
         If insertIndex = -1 Then
@@ -514,7 +526,9 @@ Public Class DynamicVisualsApplication
     ''' The same -1 append rule applies.
     ''' </summary>
     Public Sub InsertEvent(ByVal thingId As System.Guid, ByVal [event] As String, ByVal insertIndex As Integer) Implements IApplication.InsertEvent
-        RaiseEvent InsertingEvent(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent InsertingEvent(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         Dim insertedEvent As IEvent = New [Event]() With {.EventId = System.Guid.NewGuid, .Name = [event]}
         Dim theThing As IThing = EntityFinder.GetThing(_Workspace, thingId)
@@ -531,7 +545,9 @@ Public Class DynamicVisualsApplication
     ''' must lie in 0..Count.
     ''' </summary>
     Public Sub InsertState(ByVal thingName As String, ByVal state As String, ByVal insertIndex As Integer) Implements IApplication.InsertState
-        RaiseEvent InsertingState(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent InsertingState(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If insertIndex = -1 Then
             EntityFinder.GetThing(_Workspace, thingName).States.Add(state)
@@ -546,7 +562,9 @@ Public Class DynamicVisualsApplication
     ''' last in the arrangement order.
     ''' </summary>
     Public Sub InsertThing(ByVal name As String, ByVal location As Unit3D, ByVal size As Unit3D, ByVal state As String, ByVal libraryItemName As String, ByVal libraryId As System.Guid, ByVal states() As String, ByVal insertIndex As Integer, ByVal xaml As String) Implements IApplication.InsertThing
-        RaiseEvent InsertingThing(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent InsertingThing(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         ' States is copied into a new list, so later changes to the caller's array do not reach
         ' the thing. A Nothing array makes the List constructor throw.
@@ -564,7 +582,9 @@ Public Class DynamicVisualsApplication
     ''' deepest first, raising each pair of events. Re-selecting the same reference keeps both.
     ''' </summary>
     Public Sub MakeSelection(ByVal selection As Object) Implements IApplication.MakeSelection
-        RaiseEvent MakingSelection(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent MakingSelection(Me, cancel)
+        If cancel Then Return
         If _Selection IsNot selection Then
             RaiseEvent MakingSubSelection(Me, False)
             RaiseEvent MakingSubSubSelection(Me, False)
@@ -581,13 +601,17 @@ Public Class DynamicVisualsApplication
     ''' The parent selection is left as it is, and no snapshot is recorded.
     ''' </summary>
     Public Sub MakeSubSelection(ByVal subSelection As Object) Implements IApplication.MakeSubSelection
-        RaiseEvent MakingSubSelection(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent MakingSubSelection(Me, cancel)
+        If cancel Then Return
         _SubSelection = subSelection
         RaiseEvent MadeSubSelection(Me)
     End Sub
 
     Public Sub MakeSubSubSelection(ByVal subSubSelection As Object) Implements IApplication.MakeSubSubSelection
-        RaiseEvent MakingSubSubSelection(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent MakingSubSubSelection(Me, cancel)
+        If cancel Then Return
         _SubSubSelection = subSubSelection
         RaiseEvent MadeSubSubSelection(Me)
     End Sub
@@ -597,7 +621,9 @@ Public Class DynamicVisualsApplication
     ''' be restored.
     ''' </summary>
     Public Sub NewWorkspace(ByVal flags As Object) Implements IApplication.NewWorkspace
-        RaiseEvent CreatingNewWorkspace(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent CreatingNewWorkspace(Me, cancel)
+        If cancel Then Return
         Dim newLandscapeFlags As NewLandscapeArgs = Nothing
         _UndoCount = 0
         _UndoWorkspaces.Clear()
@@ -744,7 +770,9 @@ Public Class DynamicVisualsApplication
     ''' Writes the workspace to StoragePath as a workspace file (.xsw).
     ''' </summary>
     Public Sub Save() Implements IApplication.Save
-        RaiseEvent Saving(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent Saving(Me, cancel)
+        If cancel Then Return
         File.WriteAllText(CStr(_StoragePath), _Workspace.ToXml)
         RaiseEvent Saved(Me)
     End Sub
@@ -762,7 +790,6 @@ Public Class DynamicVisualsApplication
     Public Sub SetState(ByVal thingName As String, ByVal state As String) Implements IApplication.SetState
         Dim theThing As IThing = EntityFinder.GetThing(_Workspace, thingName)
         Dim stateIsReal As Boolean = False
-        RecordUndo()
         If theThing.States.Count > 0 Then
             For Each itemState In theThing.States
                 If itemState = state Then
@@ -772,7 +799,10 @@ Public Class DynamicVisualsApplication
             Next
         End If
         If stateIsReal Then
-            RaiseEvent SettingState(Me, False)
+            Dim cancel As Boolean
+            RaiseEvent SettingState(Me, cancel)
+            If cancel Then Return
+            RecordUndo()
             theThing.State = state
             RaiseEvent SettedState(Me)
         End If
@@ -833,7 +863,9 @@ Public Class DynamicVisualsApplication
     ''' Every thing with this name is moved, since names are not assumed to be unique.
     ''' </summary>
     Public Sub SetThingLocation(ByVal thingName As String, ByVal location As Unit3D) Implements IApplication.SetThingLocation
-        RaiseEvent SettingThingLocation(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent SettingThingLocation(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Workspace.Environment.Things.Count > 0 Then
             For Each thing In _Workspace.Environment.Things
@@ -846,7 +878,9 @@ Public Class DynamicVisualsApplication
     End Sub
 
     Public Sub SetWayPointLocation(ByVal commandId As System.Guid, ByVal location As Unit3D) Implements IApplication.SetWayPointLocation
-        RaiseEvent SettingWayPointLocation(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent SettingWayPointLocation(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         ' DirectCast throws InvalidCastException if the command is not a MoveThingCommand. An
         ' unknown id yields Nothing and leaves the workspace unchanged.
@@ -858,7 +892,9 @@ Public Class DynamicVisualsApplication
     End Sub
 
     Public Sub SetLandscapeColor(ByVal color As Color) Implements IApplication.SetLandscapeColor
-        RaiseEvent SettingLandscapeColor(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent SettingLandscapeColor(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         _Workspace.Environment.Landscape.Color = color
         RaiseEvent SettedLandscapeColor(Me)
@@ -868,7 +904,9 @@ Public Class DynamicVisualsApplication
     ''' The new When gets only a name here. An insertIndex of -1 appends it.
     ''' </summary>
     Public Sub InsertWhen(ByVal whenName As String, ByVal insertIndex As Integer) Implements IApplication.InsertWhen
-        RaiseEvent InsertingWhen(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent InsertingWhen(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If insertIndex = -1 Then
             _Workspace.Whens.Add(New [When] With {.Name = whenName})
@@ -883,7 +921,9 @@ Public Class DynamicVisualsApplication
     ''' inner loop so no collection changes while it is being enumerated.
     ''' </summary>
     Public Sub DeleteCondition(ByVal conditionId As System.Guid) Implements IApplication.DeleteCondition
-        RaiseEvent DeletingCondition(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingCondition(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Workspace.Whens.Count > 0 Then
             For Each whenItem In _Workspace.Whens
@@ -908,7 +948,9 @@ Public Class DynamicVisualsApplication
     ''' Removes only the first When with this id. Nothing changes if none matches.
     ''' </summary>
     Public Sub DeleteWhen(ByVal whenId As System.Guid) Implements IApplication.DeleteWhen
-        RaiseEvent DeletingWhen(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingWhen(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         Dim theWhen As IWhen = Nothing
         If _Workspace.Whens.Count > 0 Then
@@ -930,7 +972,9 @@ Public Class DynamicVisualsApplication
     ''' repeat.
     ''' </summary>
     Public Sub InsertCondition(ByVal whenId As System.Guid, ByVal condition As ICondition, ByVal insertIndex As Integer) Implements IApplication.InsertCondition
-        RaiseEvent InsertingCondition(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent InsertingCondition(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Workspace.Whens.Count > 0 Then
             For Each whenItem In _Workspace.Whens
@@ -950,7 +994,9 @@ Public Class DynamicVisualsApplication
     ''' Removes the command from the first When that contains it, then stops.
     ''' </summary>
     Public Sub DeleteWhenCommand(ByVal commandId As System.Guid) Implements IApplication.DeleteWhenCommand
-        RaiseEvent DeletingWhenCommand(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent DeletingWhenCommand(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Workspace.Whens.Count > 0 Then
             For Each whenItem In _Workspace.Whens
@@ -977,7 +1023,9 @@ Public Class DynamicVisualsApplication
     ''' appends it.
     ''' </summary>
     Public Sub InsertWhenCommand(ByVal command As ICommand, ByVal whenId As System.Guid, ByVal insertIndex As Integer) Implements IApplication.InsertWhenCommand
-        RaiseEvent InsertingWhenCommand(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent InsertingWhenCommand(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Workspace.Whens.Count > 0 Then
             For Each item In _Workspace.Whens
@@ -998,7 +1046,9 @@ Public Class DynamicVisualsApplication
     ''' raised.
     ''' </summary>
     Public Sub RenameThing(ByVal thingId As System.Guid, ByVal newName As String) Implements IApplication.RenameThing
-        RaiseEvent RenamingThing(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent RenamingThing(Me, cancel)
+        If cancel Then Return
         Dim theThing As IThing = EntityFinder.GetThing(_Workspace, thingId)
         If theThing IsNot Nothing Then
             theThing.Name = newName
@@ -1007,7 +1057,9 @@ Public Class DynamicVisualsApplication
     End Sub
 
     Public Sub RenameEvent(ByVal eventId As System.Guid, ByVal newName As String) Implements IApplication.RenameEvent
-        RaiseEvent RenamingEvent(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent RenamingEvent(Me, cancel)
+        If cancel Then Return
         Dim theEvent As IEvent = EntityFinder.GetEvent(_Workspace, eventId)
         If theEvent IsNot Nothing Then
             theEvent.Name = newName
@@ -1053,7 +1105,9 @@ Public Class DynamicVisualsApplication
     ''' Moves the selected thing one place later in the thing list. The last item stays where it is.
     ''' </summary>
     Public Sub BringSelectionForward() Implements IApplication.BringSelectionForward
-        RaiseEvent ArrangementChanging(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent ArrangementChanging(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then
@@ -1074,7 +1128,9 @@ Public Class DynamicVisualsApplication
     ''' shrinks to 3, and inserting at 3 appends the item.
     ''' </summary>
     Public Sub BringSelectionToFront() Implements IApplication.BringSelectionToFront
-        RaiseEvent ArrangementChanging(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent ArrangementChanging(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then
@@ -1092,7 +1148,9 @@ Public Class DynamicVisualsApplication
     ''' Moves the selected thing one place earlier. The first item stays where it is.
     ''' </summary>
     Public Sub SendSelectionBackward() Implements IApplication.SendSelectionBackward
-        RaiseEvent ArrangementChanging(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent ArrangementChanging(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then
@@ -1110,7 +1168,9 @@ Public Class DynamicVisualsApplication
     ''' Moves the selected thing to index 0. An item already first is left as it is.
     ''' </summary>
     Public Sub SendSelectionToBack() Implements IApplication.SendSelectionToBack
-        RaiseEvent ArrangementChanging(Me, False)
+        Dim cancel As Boolean
+        RaiseEvent ArrangementChanging(Me, cancel)
+        If cancel Then Return
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then

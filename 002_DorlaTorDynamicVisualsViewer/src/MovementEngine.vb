@@ -27,6 +27,7 @@ Public Class MovementEngine
         Dim movement As New Movement With {.Duration = duration, .MovementId = Guid.NewGuid,
                                            .ThingId = thingId, .StartPoint = startPoint, .EndPoint = endPoint}
         _Movements.Add(movement)
+        Return movement.MovementId
     End Function
 
     Private Sub _Timer_Elapsed(sender As Object, e As EventArgs) Handles _Timer.Tick

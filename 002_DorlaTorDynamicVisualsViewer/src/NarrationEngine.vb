@@ -22,12 +22,13 @@ Public Class NarrationEngine
             End If
         End If
         _Narrations.Add(n)
+        Return n.NarrationId
     End Function
 
     Private Function GetUrl(text As String)
         Dim url As String = ""
         If text IsNot Nothing Then
-            Dim i As Integer = text.IndexOf("http://")
+            Dim i As Integer = text.IndexOf("http://", StringComparison.OrdinalIgnoreCase)
             Dim ii As Integer = text.IndexOf(" ", i)
             If ii < 0 Then ii = text.Length
             Dim length As Integer = ii - i

@@ -64,7 +64,7 @@ Partial Public Class Page
         Dim cnv As Canvas
         With sender
             cnv = Nothing
-            If String.IsNullOrEmpty(.XAML) Then
+            If String.IsNullOrEmpty(.XAML) OrElse Not XamlAcceptor.AcceptXaml(.XAML) Then
                 cnv = _ResourceEngine.GetVisualWpf(.LibraryId, .LibraryItemName, .State, .VisualText)
             Else
                 Dim xaml As String = .XAML
@@ -72,7 +72,7 @@ Partial Public Class Page
                     xaml = xaml.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                 End If
                 If Not .VisualText Is Nothing Then
-                    xaml = xaml.Replace("visualtext", .VisualText)
+                    xaml = xaml.Replace("visualtext", System.Security.SecurityElement.Escape(.VisualText))
                 End If
                 cnv = XamlReader.Load(xaml)
 
@@ -114,7 +114,7 @@ Partial Public Class Page
                 For Each vis As IVisual In _Presenter.Visuals.ToArray
                     Dim tng As IThing = GetThing(vis.RepresentId)
                     Dim cnv As Canvas = Nothing
-                    If String.IsNullOrEmpty(tng.XAML) Then
+                    If String.IsNullOrEmpty(tng.XAML) OrElse Not XamlAcceptor.AcceptXaml(tng.XAML) Then
                         cnv = _ResourceEngine.GetVisualWpf(tng.LibraryId, tng.LibraryItemName, tng.State, "")
                     Else
                         Dim xaml As String = tng.XAML
@@ -174,6 +174,8 @@ Partial Public Class Page
             End If
             LoadWorkspace(xml)
             InitializeView()
+        Else
+            MessageBox.Show(e.Error.Message)
         End If
     End Sub
     Private Sub LoadWorkspace(ByVal xml As String)

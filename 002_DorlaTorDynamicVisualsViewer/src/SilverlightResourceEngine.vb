@@ -115,7 +115,7 @@ Public Class SilverlightResourceEngine
                                     xaml = xaml.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                                 End If
                                 If (visualText IsNot Nothing) Then
-                                    xaml = xaml.Replace("visualtext", visualText)
+                                    xaml = xaml.Replace("visualtext", System.Security.SecurityElement.Escape(visualText))
                                 End If
                                 ' The markup root must be a Canvas. Only XamlParseException is
                                 ' caught, so any other exception leaves the method after the

@@ -6,7 +6,7 @@ Public Class UndefinedCommand
     Public Property Name As String = "Undefined" Implements ICommand.Name
 
     Public Shared Function GetName() As Object
-        Return "MoveThing"
+        Return "Undefined"
     End Function
 
     ''' <summary>

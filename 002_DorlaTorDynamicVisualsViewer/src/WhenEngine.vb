@@ -38,6 +38,7 @@ Public Class WhenEngine
             ' Rules are read from Workspace.Whens, not from this engine's own Whens list.
             For Each [when] As IWhen In Workspace.Whens
                 Dim conditionMetCount As Integer = 0
+                Dim namesTarget As Boolean = False
                 If [when].Conditions.Count > 0 Then
                     For Each condition As ICondition In [when].Conditions
                         Select Case condition.ConditionName
@@ -45,18 +46,17 @@ Public Class WhenEngine
                                 ' The cast relies on ConditionName, so any condition named
                                 ' IsThingState must be an IsThingStateCondition.
                                 Dim thingStateCondition As IsThingStateCondition = condition
-                                ' Only conditions on the thing targeted by the command are
-                                ' counted. Conditions on other things stay unmet for this command.
-                                If thingStateCondition.ThingId = command.ThingId Then
-                                    If EntityFinder.GetThing(Workspace, thingStateCondition.ThingId).State = thingStateCondition.State Then
-                                        conditionMetCount += 1
-                                    End If
+                                ' Every condition is counted against its thing's present state; the
+                                ' rule runs only when one of them names the thing the command targeted.
+                                If thingStateCondition.ThingId = command.ThingId Then namesTarget = True
+                                If EntityFinder.GetThing(Workspace, thingStateCondition.ThingId)?.State = thingStateCondition.State Then
+                                    conditionMetCount += 1
                                 End If
                         End Select
                     Next
                 End If
                 ' If all conditions are met, then fire commands.
-                If conditionMetCount = [when].Conditions.Count Then
+                If conditionMetCount = [when].Conditions.Count AndAlso (namesTarget OrElse conditionMetCount = 0) Then
                     ' A rule with no conditions matches on every SetState command, because zero
                     ' equals zero.
                     If [when].Commands.Count > 0 Then

@@ -122,7 +122,7 @@ Public Class Workspace
             Dim landscapeElements As IEnumerable(Of XElement) = workspaceElement.Descendants("Landscape")
             If landscapeElements.Count > 0 Then
                 Dim landscapeElement As XElement = landscapeElements.ElementAtOrDefault(0)
-                Dim landscapeColor As String = landscapeElement.Attribute("Color").Value
+                Dim landscapeColor As String = landscapeElement.Attribute("Color")?.Value
                 If Not landscapeColor Is Nothing Then
                     Dim parts() As String = landscapeColor.Split(","c)
                     If Not parts Is Nothing AndAlso parts.Length = 4 Then

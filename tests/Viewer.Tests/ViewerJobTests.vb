@@ -1,6 +1,7 @@
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Windows
 Imports System.Windows.Browser
 Imports System.Windows.Controls
@@ -130,13 +131,13 @@ Public Class ViewerJobTests
     <Test>
     Public Sub SetStateRebuildsTheVisualFromTheLibraryOrTheThingsOwnXaml()
         Dim page As Page = Start(WorkspaceXml(
-            ThingXml(1, "Lamp", 100, 100, EventXml("OnLoad", SetStateXml(1, "On", "lit"))) &
-            ThingXml(2, "Sign", 200, 100, EventXml("OnLoad", SetStateXml(2, "On", "hi")), "<XAML><Canvas Width=""50"" Height=""10""><TextBlock Text=""visualtext"" /></Canvas></XAML>")))
+            ThingXml(1, "Lamp", 100, 100, EventXml("OnLoad", SetStateXml(1, "On", "salt &amp; ""pepper"""))) &
+            ThingXml(2, "Sign", 200, 100, EventXml("OnLoad", SetStateXml(2, "On", "a &lt; b")), "<XAML><Canvas Width=""50"" Height=""10""><TextBlock Text=""visualtext"" /></Canvas></XAML>")))
         Dim canvas As Canvas = CType(page.FindName("PresenterCanvas"), Canvas)
         Assert.That(canvas.Children.OfType(Of Canvas).Count, [Is].EqualTo(2))
         Dim lamp As Canvas = ViewerStartTests.VisualOf(page, "Lamp"), sign As Canvas = ViewerStartTests.VisualOf(page, "Sign")
         Assert.That({lamp.Width, Canvas.GetLeft(lamp), Canvas.GetTop(lamp), sign.Width}, [Is].EqualTo({40, 80, 85, 50}))
-        Assert.That({lamp, sign}.Select(Function(v) v.Children.OfType(Of TextBlock).Single.Text), [Is].EqualTo({"lit", "hi"}))
+        Assert.That({lamp, sign}.Select(Function(v) v.Children.OfType(Of TextBlock).Single.Text), [Is].EqualTo({"salt & ""pepper""", "a < b"}))
     End Sub
 
     <Test>
@@ -172,7 +173,7 @@ Public Class ViewerJobTests
         Try
             Dim url As String = $"=http://127.0.0.1:{port}/"
             Dim page As Page = Start(WorkspaceXml(ThingXml(1, "Lamp", 100, 100, EventXml("OnLoad",
-                SetStateXml(1, url & "state", url & "text"), NarrateXml(url & "caption", 2000), NarrateXml(url & "missing", 2000)))))
+                SetStateXml(1, url.Replace("http", "HTTP") & "state", url & "text"), NarrateXml(url.Replace("http", "Http") & "caption", 2000), NarrateXml(url & "missing", 2000)))))
             Assert.That(ViewerStartTests.VisualOf(page, "Lamp").Children.OfType(Of TextBlock).Single.Text, [Is].EqualTo("from the web"))
             Assert.That(page.Presenter.Application.NarrationEngine.Narrations.Select(Function(n) n.Text), [Is].EqualTo({"said", ""}))
         Finally
@@ -184,7 +185,8 @@ Public Class ViewerJobTests
     Public Sub RefusedAndCorruptWorkspacesAreReportedAndTheViewerStaysUp()
         Dim cases As New Dictionary(Of String, String) From {
             {"<x:Code />", "XAML <x:Code> elements are not allowed."}, {"<WebBrowser />", "XAML <WebBrowser> elements are not allowed."},
-            {"<Clipboard />", "XAML <Clipboard> elements are not allowed."}, {"<x:XamlReader />", "XAML <x:XamlReader> elements are not allowed."}}
+            {"<Clipboard />", "XAML <Clipboard> elements are not allowed."}, {"<x:XamlReader />", "XAML <x:XamlReader> elements are not allowed."},
+            {"<y:Code xmlns:y=""http://schemas.microsoft.com/winfx/2006/xaml"" />", "XAML <x:Code> elements are not allowed."}}
         Dim good As String = WorkspaceXml(ThingXml(1, "A", 100, 100, ""))
         cases.Add(good.Substring(0, 200), "This workspace is corrupted.")
         For Each [case] In cases
@@ -260,15 +262,16 @@ Public Class CommandRuleTests
 
     <Test>
     Public Sub SetStateTakesOnlyTheThingsStatesAndRunsOnlyRulesOnThatThing()
-        Dim app As IApplication = Application(ThingXml(1, "A", 0, 0, "") & ThingXml(2, "B", 0, 0, ""), RuleXml(2, "Off", NarrateXml("b off", 1000)))
+        Dim bothCriteria As String = Regex.Match(RuleXml(2, "Off"), "<Criteria.*</Criteria>").Value
+        Dim app As IApplication = Application(ThingXml(1, "A", 0, 0, "") & ThingXml(2, "B", 0, 0, ""), RuleXml(2, "Off", NarrateXml("b off", 1000)) & RuleXml(1, "On", bothCriteria, NarrateXml("both", 1000)))
         Dim a As IThing = app.Workspace.Environment.Things(0), b As IThing = app.Workspace.Environment.Things(1)
         app.CommandEngine.FireCommand(New SetStateCommand With {.ThingId = a.ThingId, .State = "Blue"})
         Assert.That({a.State, _Fired.Count.ToString}, [Is].EqualTo({"Off", "0"}))
         app.CommandEngine.FireCommand(New SetStateCommand With {.ThingId = a.ThingId, .State = "On"})
         Assert.That(a.State, [Is].EqualTo("On"))
-        Assert.That(app.NarrationEngine.Narrations, [Is].Empty, "the rule names B, which is Off, but A changed")
+        Assert.That(app.NarrationEngine.Narrations.Select(Function(n) n.Text), [Is].EqualTo({"both"}), "the first rule names only B, which is Off, but A changed")
         app.CommandEngine.FireCommand(New SetStateCommand With {.ThingId = b.ThingId, .State = "Off"})
-        Assert.That(app.NarrationEngine.Narrations.Select(Function(n) n.Text), [Is].EqualTo({"b off"}))
+        Assert.That(app.NarrationEngine.Narrations.Select(Function(n) n.Text), [Is].EqualTo({"both", "b off", "both"}))
     End Sub
 
 End Class

@@ -72,6 +72,12 @@ Public Class WorkspaceEditingTests
         Assert.That(ball.States, [Is].EqualTo({"Green", "Blue"}))
         Assert.That({ball.Name, ball.State}, [Is].EqualTo({"Globe", "Blue"}))
         Fire(New MakeSelectionApplicationCommand With {.Selection = ball})
+        ' A handler of DeletingThing can cancel the delete.
+        Dim refuse As Boolean = True
+        AddHandler App.DeletingThing, Sub(a As IApplication, ByRef cancel As Boolean) cancel = refuse
+        Fire(New DeleteThingApplicationCommand With {.ThingId = ball.ThingId})
+        Assert.That(Things, [Is].EqualTo({ball}))
+        refuse = False
         Fire(New DeleteThingApplicationCommand With {.ThingId = ball.ThingId})
         Assert.That(Things, [Is].Empty)
         Assert.That(App.Selection, [Is].Null)

@@ -42,7 +42,7 @@ Public Class WorkspaceFileTests
         Dim source As String = TempFile(), target As String = TempFile(), raised As New List(Of String)
         File.WriteAllText(source, xml)
         App.Open(source, Nothing)
-        AddHandler App.Saving, Sub(a, c) raised.Add("Saving " & File.Exists(target))
+        AddHandler App.Saving, Sub(a As IApplication, ByRef c As Boolean) raised.Add("Saving " & File.Exists(target))
         AddHandler App.Saved, Sub(a) raised.Add("Saved " & File.Exists(target))
         App.SaveAs(target, "flags")
 
