@@ -302,7 +302,7 @@ Partial Public Class DesignerWindow
 
                                         ' The text is parsed here, but the thing is created from
                                         ' the original file text in _Xaml.
-                                        Dim _Stream As New MemoryStream(Encoding.ASCII.GetBytes(_Xaml))
+                                        Dim _Stream As New MemoryStream(Encoding.UTF8.GetBytes(_Xaml))
 
                                         Dim _Visual As Canvas = XamlReader.Load(_Stream)
 
@@ -389,6 +389,8 @@ Partial Public Class DesignerWindow
                                     _Application.ApplicationEngine.FireCommand(New InsertThingApplicationCommand() With {.CommandId = Guid.NewGuid, .LibraryId = Nothing, .LibraryItemName = "", .Location = New Unit3D() With {.X = 200, .Y = 0, .Z = 200}, .ThingName = "ImportedVisual" & GetThingNameIncrement("ImportedVisual"), .State = "SingleState", .States = {"SingleState"}, .Xaml = _FullXaml})
 
                                 End If
+
+                                _Source.Dispose()
 
                             End If
 
@@ -486,10 +488,10 @@ Partial Public Class DesignerWindow
     End Function
 
     ''' <summary>
-    ''' Returns the time, in the unit of Delay, at which the event's latest-starting command begins,
-    ''' plus that command's Duration when it is a move. When the event holds any MoveThingCommand,
-    ''' only move commands are compared; otherwise every command is. Ties keep the first command
-    ''' found. An event that is Nothing or has no commands gives 0.
+    ''' Returns the time, in the unit of Delay, at which the event's latest-ending move ends (its
+    ''' Delay plus Duration). When the event holds no MoveThingCommand, every command is compared by
+    ''' Delay alone and the latest start is returned. Ties keep the first command found. An event
+    ''' that is Nothing or has no commands gives 0.
     ''' </summary>
     Private Function GetTimeToComplete([event] As IEvent)
 
@@ -513,7 +515,7 @@ Partial Public Class DesignerWindow
 
                             Else
 
-                                If _Command.Delay > _CommandWithTheHighestDelay.Delay Then
+                                If _Command.Delay + DirectCast(_Command, MoveThingCommand).Duration > _CommandWithTheHighestDelay.Delay + DirectCast(_CommandWithTheHighestDelay, MoveThingCommand).Duration Then
 
                                     _CommandWithTheHighestDelay = _Command
 
@@ -558,8 +560,8 @@ Partial Public Class DesignerWindow
         End If
 
 
-        ' The command is chosen by Delay alone. For moves with Delay 0 and Duration 1000 and Delay
-        ' 500 and Duration 250, the second is chosen and the result is 500 + 250 = 750.
+        ' A move is chosen by its end. For moves with Delay 0 and Duration 1000 and Delay 500 and
+        ' Duration 250, the first is chosen and the result is 0 + 1000 = 1000.
         If Not IsNothing(_CommandWithTheHighestDelay) Then
 
             _Return = _CommandWithTheHighestDelay.Delay

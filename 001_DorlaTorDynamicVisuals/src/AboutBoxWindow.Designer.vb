@@ -159,6 +159,7 @@ Partial Class AboutBoxWindow
         '
         'HelpLabel
         '
+        Me.HelpLabel.AutoSize = True
         Me.HelpLabel.Name = "Help"
         Me.HelpLabel.Text = "Help: www.visuals-help.example/dynamicvisuals/help or (555)555-0100"
         Me.HelpLabel.Location = New System.Drawing.Point(219, 262)

@@ -75,9 +75,10 @@ Public Class CommandDialog
                 ' unchanged.
                 MoveThingCommand.CommandId = System.Guid.NewGuid
                 ' The grid shows seconds and the command stores milliseconds, e.g. 2.5 s becomes
-                ' 2500. The loader divides by 1000 to go back.
-                MoveThingCommand.Delay = Properties.Delay * 1000
-                MoveThingCommand.Duration = Properties.Duration * 1000
+                ' 2500, and a time past the Integer range is held at its end. The loader divides by
+                ' 1000 to go back.
+                MoveThingCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
+                MoveThingCommand.Duration = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Duration * 1000))
                 ' The grid's Y is written to the Z axis of the point. The point's Y is left at its
                 ' default, so a move stays in the X/Z plane.
                 MoveThingCommand.Point = New Unit3D With {.X = Properties.X, .Z = Properties.Y}
@@ -99,7 +100,7 @@ Public Class CommandDialog
                     SetStateCommand.CommandId = System.Guid.NewGuid
                     SetStateCommand.ThingId = SetStateThing.ThingId
                     SetStateCommand.State = Properties.State
-                    SetStateCommand.Delay = Properties.Delay * 1000
+                    SetStateCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
                     SetStateCommand.VisualText = Properties.Text
                     _Command = SetStateCommand
                 End If
@@ -108,13 +109,13 @@ Public Class CommandDialog
                 Dim Thing As IThing = EntityFinder.GetThing(_Application.Workspace, Properties.Visual)
                 ' The event is looked up by thing name and event name. Both must resolve before
                 ' the command is built.
-                Dim [Event] As IEvent = EntityFinder.GetEvent(_Application.Workspace, Properties.Visual, Properties.Event)
+                Dim [Event] As IEvent = If(Thing Is Nothing, Nothing, EntityFinder.GetEvent(_Application.Workspace, Properties.Visual, Properties.Event))
                 If Thing Is Nothing Then SuccessfullClose = False : MsgBox("The name is not valid.")
                 If [Event] Is Nothing Then SuccessfullClose = False : MsgBox("The state is not valid.")
                 If SuccessfullClose = True Then
                     Dim ExecuteEventCommand As New ExecuteEventCommand
                     ExecuteEventCommand.CommandId = System.Guid.NewGuid
-                    ExecuteEventCommand.Delay = Properties.Delay * 1000
+                    ExecuteEventCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
                     ExecuteEventCommand.EventId = [Event].EventId
                     ExecuteEventCommand.ThingId = Thing.ThingId
                     _Command = ExecuteEventCommand
@@ -123,8 +124,8 @@ Public Class CommandDialog
                 Dim Properties As NarrateProperties = CommandProperties.SelectedObject
                 Dim NarrateCommand As New NarrateCommand
                 NarrateCommand.CommandId = System.Guid.NewGuid
-                NarrateCommand.Delay = Properties.Delay * 1000
-                NarrateCommand.Duration = Properties.Duration * 1000
+                NarrateCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
+                NarrateCommand.Duration = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Duration * 1000))
                 NarrateCommand.Text = Properties.Text
                 _Command = NarrateCommand
         End Select
@@ -186,8 +187,9 @@ Public Class CommandDialog
             Case "Execute Event" 'ExecuteEventCommand
                 If _Command.GetType().Equals(GetType(ExecuteEventCommand)) Then
                     Dim data As ExecuteEventCommand = _Command
-                    Dim thingname As String = EntityFinder.GetThing(_Application.Workspace, data.ThingId).Name
-                    Dim eventname As String = EntityFinder.GetEvent(_Application.Workspace, data.EventId).Name
+                    ' A thing or event removed since leaves its field empty, and OK reports it.
+                    Dim thingname As String = If(EntityFinder.GetThing(_Application.Workspace, data.ThingId)?.Name, "")
+                    Dim eventname As String = If(EntityFinder.GetEvent(_Application.Workspace, data.EventId)?.Name, "")
                     Dim properties As New ExecuteEventProperties
                     properties.Delay = data.Delay / 1000
                     properties.Event = eventname

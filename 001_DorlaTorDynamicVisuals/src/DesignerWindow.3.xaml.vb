@@ -113,7 +113,7 @@ Partial Public Class DesignerWindow
 
     ' Re-firing the same selection runs the MadeSelection handler again. That refreshes the
     ' deselect button as well as the view. The type check matches the exact Thing type only.
-    If _Application.Selection.GetType.Equals(GetType(Thing)) Then
+    If _Application.Selection IsNot Nothing AndAlso _Application.Selection.GetType.Equals(GetType(Thing)) Then
       _Application.ApplicationEngine.FireCommand(New MakeSelectionApplicationCommand With {.CommandId = System.Guid.NewGuid, .Selection = _Application.Selection})
     End If
 
@@ -266,7 +266,7 @@ Partial Public Class DesignerWindow
       _ThingStateChangeButton = Nothing
     End If
 
-    If _Application.Selection IsNot Nothing AndAlso _Application.GetType.Equals(GetType(Thing)) AndAlso _ThingStateChangeButton IsNot Nothing Then
+    If _Application.Selection IsNot Nothing AndAlso _Application.Selection.GetType.Equals(GetType(Thing)) AndAlso _ThingStateChangeButton IsNot Nothing Then
       DesignerCanvas.Children.Remove(_ThingStateChangeButton)
       _ThingStateChangeButton = Nothing
     End If
@@ -327,7 +327,7 @@ Partial Public Class DesignerWindow
 
           AddHandler thingStateButton.Click, AddressOf ThingStateChange_MouseDown
 
-          Canvas.SetLeft(thingStateButton, Canvas.GetLeft(SelectionHalo) - thingStateButton.Width)
+          Canvas.SetLeft(thingStateButton, Canvas.GetLeft(SelectionHalo) - 24)
           Canvas.SetTop(thingStateButton, Canvas.GetTop(SelectionHalo))
 
           DesignerCanvas.Children.Add(thingStateButton)
@@ -382,7 +382,7 @@ Partial Public Class DesignerWindow
                   thingCenterY = thingCenterY + (thisMove.Point.Z - thingCenterY)
 
                   'create a way point circle in that location
-                  Dim endPoint As New Ellipse With {.Height = _WayPointWidth, .Width = _WayPointHeight, .Fill = _WayPointBrush, .Tag = thisMove.CommandId}
+                  Dim endPoint As New Ellipse With {.Height = _WayPointHeight, .Width = _WayPointWidth, .Fill = _WayPointBrush, .Tag = thisMove.CommandId}
                   wayPointList.Add(endPoint)
 
                   DesignerCanvas.Children.Add(endPoint)
@@ -438,6 +438,10 @@ Partial Public Class DesignerWindow
       Canvas.SetLeft(DesignerNarrationMenu, Canvas.GetLeft(SelectionHalo) + SelectionHalo.Width)
       Canvas.SetTop(DesignerNarrationMenu, Canvas.GetTop(SelectionHalo))
       DesignerNarrationMenu.Visibility = Visibility.Visible
+
+    Else
+
+      DesignerNarrationMenu.Visibility = Visibility.Collapsed
 
     End If
 

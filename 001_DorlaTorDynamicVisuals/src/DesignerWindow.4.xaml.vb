@@ -141,14 +141,14 @@ Partial Public Class DesignerWindow
                         mi.Width = 24
                         mi.Height = 24
                         Dim miv As Viewbox = mi
-                        If String.IsNullOrEmpty(thing.XAML) Then
+                        If String.IsNullOrEmpty(thing.XAML) OrElse Not XamlAcceptor.AcceptXaml(thing.XAML) Then
                             miv.Child = _ResourceEngine.GetVisualWpf(thing.LibraryId, thing.LibraryItemName, state, Nothing)
                         Else
                             Dim x As String = thing.XAML
                             If x.Contains("<abrv />") Then
                                 x = x.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                             End If
-                            Dim s As New IO.MemoryStream(System.Text.ASCIIEncoding.ASCII.GetBytes(x))
+                            Dim s As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(x))
                             miv.Child = CType(Markup.XamlReader.Load(s), UIElement)
                             s.Close()
                         End If
@@ -174,11 +174,11 @@ Partial Public Class DesignerWindow
                         vb.Width = 20
                         vb.Height = 20
                         Dim vbox As Viewbox = vb
-                        If String.IsNullOrEmpty(t.XAML) Then
+                        If String.IsNullOrEmpty(t.XAML) OrElse Not XamlAcceptor.AcceptXaml(t.XAML) Then
                             vbox.Child = _ResourceEngine.GetVisualWpf(t.LibraryId, t.LibraryItemName, t.State, Nothing)
                         Else
                             If Not t.XAML.Contains("<abrv />") Then
-                                Dim s As New IO.MemoryStream(System.Text.ASCIIEncoding.ASCII.GetBytes(t.XAML))
+                                Dim s As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(t.XAML))
                                 vbox.Child = CType(Markup.XamlReader.Load(s), UIElement)
                                 s.Close()
                             End If
@@ -401,14 +401,14 @@ Partial Public Class DesignerWindow
                     End If
 
                     Dim box As Canvas = Nothing
-                    If String.IsNullOrEmpty(t.XAML) Then
+                    If String.IsNullOrEmpty(t.XAML) OrElse Not XamlAcceptor.AcceptXaml(t.XAML) Then
                         box = _ResourceEngine.GetVisualWpf(t.LibraryId, t.LibraryItemName, t.State, "Double-click to edit text.")
                     Else
                         Dim x As String = t.XAML
                         If x.Contains("<abrv />") Then
                             x = x.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                         End If
-                        Dim s As New IO.MemoryStream(System.Text.ASCIIEncoding.ASCII.GetBytes(x))
+                        Dim s As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(x))
                         box = CType(Markup.XamlReader.Load(s), Canvas)
                         s.Close()
                     End If
@@ -431,7 +431,7 @@ Partial Public Class DesignerWindow
                         InitializeThingContextMenus(box, t)
 
                         If (Not _Application.Selection Is Nothing) Then
-                            If t.ThingId = v.RepresentId Then
+                            If t Is _Application.Selection Then
                                 selectedCanvas = box
                             End If
                         End If
@@ -527,8 +527,8 @@ Partial Public Class DesignerWindow
                                     startY += (movement.Point.Z - startY)
 
                                     Dim endball As New Ellipse
-                                    endball.Height = CType(_WayPointWidth, Double)
-                                    endball.Width = CType(_WayPointHeight, Double)
+                                    endball.Height = CType(_WayPointHeight, Double)
+                                    endball.Width = CType(_WayPointWidth, Double)
                                     endball.Fill = _WayPointBrush
                                     endball.Tag = movement.CommandId
 
@@ -582,7 +582,9 @@ Partial Public Class DesignerWindow
         Panel.SetZIndex(Designer2DContextMenu, 100605)
         Panel.SetZIndex(DesignerNarrationMenu, 100001)
 
-        DesignerNarrationMenu.Visibility = Visibility.Collapsed
+        If (_Application.Selection Is Nothing) OrElse Not _Application.Selection.GetType.Equals(GetType(Thing)) Then
+            DesignerNarrationMenu.Visibility = Visibility.Collapsed
+        End If
 
     End Sub
 

@@ -231,10 +231,10 @@ Partial Public Class DesignerWindow
                                         Dim MoveThingCommand As MoveThingCommand = DirectCast(Command, MoveThingCommand)
                                         If MoveThingCommand.ThingId = Thing.ThingId Then
                                             With MoveThingCommand
-                                                ' Only X and Z are carried into the new Unit3D. The
+                                                ' X and Z are shifted and Y is kept. The
                                                 ' waypoint is changed on the command object itself,
                                                 ' not through FireCommand.
-                                                .Point = New Unit3D With {.X = MoveThingCommand.Point.X + DeltaX, .Z = MoveThingCommand.Point.Z + DeltaZ}
+                                                .Point = New Unit3D With {.X = MoveThingCommand.Point.X + DeltaX, .Y = MoveThingCommand.Point.Y, .Z = MoveThingCommand.Point.Z + DeltaZ}
                                             End With
                                         End If
                                     End If
@@ -461,7 +461,8 @@ Partial Public Class DesignerWindow
                 ' The dialog repeats until an accepted name is sent or the user cancels.
                 Do While Retry
                     If Dialog.ShowDialog = Forms.DialogResult.OK Then
-                        If EntityFinder.GetThing(_Application.Workspace, Dialog.Rename) Is Nothing Then
+                        ' The name is checked against the other events of the same thing.
+                        If Not CType(EntityFinder.GetThingOfEvent(_Application.Workspace, [Event].EventId), IThing).Events.Any(Function(other) other IsNot [Event] AndAlso other.Name = Dialog.Rename) Then
                             _Application.ApplicationEngine.FireCommand( _
                                 New RenameEventApplicationCommand _
                                 With {

@@ -125,7 +125,7 @@ Partial Public Class DesignerWindow
                 Dim mscommand As MakeSubSelectionApplicationCommand
                 mscommand = New MakeSubSelectionApplicationCommand
                 mscommand.CommandId = Guid.NewGuid
-                mscommand.SubSelection = insertCommand
+                mscommand.SubSelection = insertCommand.Condition
                 _Application.ApplicationEngine.FireCommand(mscommand)
             End If
         End If

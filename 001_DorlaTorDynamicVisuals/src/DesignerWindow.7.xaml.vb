@@ -208,7 +208,7 @@ Partial Public Class DesignerWindow
         If itm IsNot Nothing Then
             Dim cnva As Canvas = Nothing
 
-            If String.IsNullOrEmpty(itm.XAML) Then
+            If String.IsNullOrEmpty(itm.XAML) OrElse Not XamlAcceptor.AcceptXaml(itm.XAML) Then
                 cnva = _ResourceEngine.GetVisualWpf(itm.LibraryId, itm.LibraryItemName, itm.State, Nothing)
             Else
                 Dim stream As MemoryStream
@@ -216,7 +216,7 @@ Partial Public Class DesignerWindow
                 If xaml.Contains("<abrv />") Then
                     xaml = xaml.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                 End If
-                stream = New MemoryStream(System.Text.Encoding.ASCII.GetBytes(xaml))
+                stream = New MemoryStream(System.Text.Encoding.UTF8.GetBytes(xaml))
 
                 cnva = XamlReader.Load(stream)
                 stream.Close()

@@ -108,7 +108,7 @@ Public Class LocalResourceEngine
                             xaml = xaml.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                         End If
                         If visualText IsNot Nothing Then
-                            xaml = xaml.Replace("visualtext", visualText)
+                            xaml = xaml.Replace("visualtext", System.Security.SecurityElement.Escape(visualText))
                         End If
                         result = CType(XamlReader.Parse(xaml), Canvas)
                     End If

@@ -60,9 +60,8 @@ Public Class LocationDialog
                 ValueZ = 0.0
             End If
 
-            ' A new location is built, so only X and Z come from the fields; other members are not
-            ' copied from the old one.
-            _ThingLocation = New Unit3D
+            ' A new location is built with X and Z from the fields and Y kept from the old one.
+            _ThingLocation = New Unit3D With {.Y = _ThingLocation.Y}
             _ThingLocation.X = ValueX
             _ThingLocation.Z = ValueZ
         End If

@@ -32,9 +32,9 @@ Public Class NewMoveDialog
 
         ' Empty or unparsable text leaves zero, giving a 0 ms delay.
         Double.TryParse(DelayTextBox.Text, dblTimeSeconds)
-        ' Rounds to whole milliseconds, e.g. 1.5 s gives 1500; CInt throws OverflowException past
-        ' the Integer range.
-        intDelay = CInt(dblTimeSeconds * 1000)
+        ' Rounds to whole milliseconds, e.g. 1.5 s gives 1500; a delay past the Integer range is
+        ' held at its end.
+        intDelay = CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, dblTimeSeconds * 1000)))
 
         Return intDelay
     End Function

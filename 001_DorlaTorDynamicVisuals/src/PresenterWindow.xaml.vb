@@ -38,15 +38,18 @@ Public Class PresenterWindow
         Dim myThing As IThing = sender
         Dim visualCanvas As Canvas = Nothing
         'handle new images
-        If String.IsNullOrEmpty(myThing.XAML) Then
+        If String.IsNullOrEmpty(myThing.XAML) OrElse Not XamlAcceptor.AcceptXaml(myThing.XAML) Then
             visualCanvas = _ResourceEngine.GetVisualWpf(myThing.LibraryId, _
                                                  myThing.LibraryItemName, myThing.State, myThing.VisualText)
         Else
             Dim myXaml As String = myThing.XAML
-            If Not myThing.VisualText Is Nothing Then
-                myXaml = myXaml.Replace("visualtext", myThing.VisualText)
+            If myXaml.Contains("<abrv />") Then
+                myXaml = myXaml.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
             End If
-            Dim xamlStream As New MemoryStream(ASCIIEncoding.ASCII.GetBytes(myXaml))
+            If Not myThing.VisualText Is Nothing Then
+                myXaml = myXaml.Replace("visualtext", System.Security.SecurityElement.Escape(myThing.VisualText))
+            End If
+            Dim xamlStream As New MemoryStream(Encoding.UTF8.GetBytes(myXaml))
             visualCanvas = CType(XamlReader.Load(xamlStream), System.Windows.Controls.Canvas)
             xamlStream.Close()
         End If
@@ -86,7 +89,7 @@ Public Class PresenterWindow
                     Dim thing As IThing = GetThing(presenterVisual.RepresentId)
                     Dim visualCanvas As Canvas = Nothing
 
-                    If String.IsNullOrEmpty(thing.XAML) Then
+                    If String.IsNullOrEmpty(thing.XAML) OrElse Not XamlAcceptor.AcceptXaml(thing.XAML) Then
                         visualCanvas = _ResourceEngine.GetVisualWpf(thing.LibraryId, _
                                                              thing.LibraryItemName, thing.State, "")
 
@@ -95,7 +98,7 @@ Public Class PresenterWindow
                         If myXaml.Contains("<abrv />") Then
                             myXaml = myXaml.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                         End If
-                        Dim xamlStream As New MemoryStream(ASCIIEncoding.ASCII.GetBytes(myXaml.Replace("visualtext", "")))
+                        Dim xamlStream As New MemoryStream(Encoding.UTF8.GetBytes(myXaml.Replace("visualtext", "")))
                         visualCanvas = CType(XamlReader.Load(xamlStream), System.Windows.Controls.Canvas)
                         xamlStream.Close()
                     End If

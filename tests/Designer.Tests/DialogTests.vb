@@ -56,6 +56,7 @@ Public Class DialogTests
         Dim about As New AboutBoxWindow
         about.Show()
         Assert.That(Find(Of Label)(about, "LabelVersion").Text, [Is].Not.Empty)
+        Assert.That(Find(Of Label)(about, "Help").Width, [Is].AtLeast(Find(Of Label)(about, "Help").PreferredWidth))
         about.Close()
         Dim splash As New SplashScreen
         splash.Show()
@@ -125,6 +126,19 @@ Public Class DialogTests
     End Sub
 
     <Test>
+    Public Sub CommandDialogOpensAnEventExecutionWhoseThingIsGoneWithTheFieldsEmpty()
+        Dim dialog As New CommandDialog With {.Application = _App, .Command = New ExecuteEventCommand With {.ThingId = Guid.NewGuid, .EventId = Guid.NewGuid}}
+        Assert.That({Grid(dialog).Visual, Grid(dialog).Event}, [Is].EqualTo({"", ""}))
+    End Sub
+
+    <Test>
+    Public Sub CommandDialogHoldsATimePastTheIntegerRangeAtItsEnd()
+        Dim dialog As New CommandDialog With {.Application = _App, .Command = New NarrateCommand}
+        Assert.That(Press(dialog, Sub() Grid(dialog).Delay = 3000000), [Is].EqualTo(DialogResult.OK))
+        Assert.That(dialog.Command.Delay, [Is].EqualTo(Integer.MaxValue))
+    End Sub
+
+    <Test>
     Public Sub CommandDialogTurnsAnUndefinedCommandIntoTheChosenType()
         Dim dialog As New CommandDialog With {.Application = _App, .Command = New UndefinedCommand}
         Press(dialog, Sub() Find(Of ComboBox)(dialog, "CommandType").Text = "Caption")
@@ -162,7 +176,7 @@ Public Class DialogTests
                           Assert.That(dialog.MoveWaypoints, [Is].True)
                           Find(Of CheckBox)(dialog, "chkMoveWaypoints").Checked = False
                       End Sub)
-        Assert.That({dialog.ThingLocation.X, dialog.ThingLocation.Z}, [Is].EqualTo({10, 25}))
+        Assert.That({dialog.ThingLocation.X, dialog.ThingLocation.Y, dialog.ThingLocation.Z}, [Is].EqualTo({10, 7, 25}))
         Assert.That(dialog.MoveWaypoints, [Is].False)
     End Sub
 
@@ -193,6 +207,9 @@ Public Class DialogTests
         dialog.EventName = "OnLoad"
         Press(dialog, Sub() Find(Of TextBox)(dialog, "DelayTextBox").Text = (1.5).ToString)
         Assert.That({dialog.EventName, dialog.Delay.ToString}, [Is].EqualTo({"OnLoad", "1500"}))
+        Dim longer As New NewMoveDialog
+        Press(longer, Sub() Find(Of TextBox)(longer, "DelayTextBox").Text = (3000000).ToString)
+        Assert.That(longer.Delay, [Is].EqualTo(Integer.MaxValue))
     End Sub
 
     <Test>
