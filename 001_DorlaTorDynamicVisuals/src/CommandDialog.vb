@@ -77,8 +77,8 @@ Public Class CommandDialog
                 ' The grid shows seconds and the command stores milliseconds, e.g. 2.5 s becomes
                 ' 2500, and a time past the Integer range is held at its end. The loader divides by
                 ' 1000 to go back.
-                MoveThingCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
-                MoveThingCommand.Duration = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Duration * 1000))
+                MoveThingCommand.Delay = Milliseconds(Properties.Delay)
+                MoveThingCommand.Duration = Milliseconds(Properties.Duration)
                 ' The grid's Y is written to the Z axis of the point. The point's Y is left at its
                 ' default, so a move stays in the X/Z plane.
                 MoveThingCommand.Point = New Unit3D With {.X = Properties.X, .Z = Properties.Y}
@@ -100,7 +100,7 @@ Public Class CommandDialog
                     SetStateCommand.CommandId = System.Guid.NewGuid
                     SetStateCommand.ThingId = SetStateThing.ThingId
                     SetStateCommand.State = Properties.State
-                    SetStateCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
+                    SetStateCommand.Delay = Milliseconds(Properties.Delay)
                     SetStateCommand.VisualText = Properties.Text
                     _Command = SetStateCommand
                 End If
@@ -115,7 +115,7 @@ Public Class CommandDialog
                 If SuccessfullClose = True Then
                     Dim ExecuteEventCommand As New ExecuteEventCommand
                     ExecuteEventCommand.CommandId = System.Guid.NewGuid
-                    ExecuteEventCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
+                    ExecuteEventCommand.Delay = Milliseconds(Properties.Delay)
                     ExecuteEventCommand.EventId = [Event].EventId
                     ExecuteEventCommand.ThingId = Thing.ThingId
                     _Command = ExecuteEventCommand
@@ -124,8 +124,8 @@ Public Class CommandDialog
                 Dim Properties As NarrateProperties = CommandProperties.SelectedObject
                 Dim NarrateCommand As New NarrateCommand
                 NarrateCommand.CommandId = System.Guid.NewGuid
-                NarrateCommand.Delay = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Delay * 1000))
-                NarrateCommand.Duration = Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, Properties.Duration * 1000))
+                NarrateCommand.Delay = Milliseconds(Properties.Delay)
+                NarrateCommand.Duration = Milliseconds(Properties.Duration)
                 NarrateCommand.Text = Properties.Text
                 _Command = NarrateCommand
         End Select
@@ -134,6 +134,13 @@ Public Class CommandDialog
             Me.Close()
         End If
     End Sub
+
+    ''' <summary>
+    ''' The grid's seconds as whole milliseconds; a time past the Integer range is held at its end.
+    ''' </summary>
+    Friend Shared Function Milliseconds(ByVal seconds As Double) As Integer
+        Return CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, seconds * 1000)))
+    End Function
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel

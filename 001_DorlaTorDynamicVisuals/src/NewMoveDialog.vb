@@ -34,7 +34,7 @@ Public Class NewMoveDialog
         Double.TryParse(DelayTextBox.Text, dblTimeSeconds)
         ' Rounds to whole milliseconds, e.g. 1.5 s gives 1500; a delay past the Integer range is
         ' held at its end.
-        intDelay = CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, dblTimeSeconds * 1000)))
+        intDelay = CommandDialog.Milliseconds(dblTimeSeconds)
 
         Return intDelay
     End Function
