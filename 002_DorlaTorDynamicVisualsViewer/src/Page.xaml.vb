@@ -9,7 +9,6 @@ Imports System.Net
 Imports System.Windows.Browser
 Imports System.Windows.Media
 Imports DorlaTor.DynamicVisuals.Viewer.Libraries
-Imports DorlaTor.DynamicVisuals.Commands
 Imports System.Windows.Markup
 
 Partial Public Class Page

@@ -1,6 +1,5 @@
 Imports DorlaTor.DynamicVisuals.Viewer.Libraries
 Imports System.Windows
-Imports DorlaTor.DynamicVisuals.Viewer.ws
 Imports System.ComponentModel
 Namespace Services
 Public Interface ICommunityService
