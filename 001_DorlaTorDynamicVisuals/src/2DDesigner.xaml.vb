@@ -944,7 +944,7 @@ Partial Public Class DesignerWindow
 
     End Sub
 
-    Private Sub _CommunityService_AddingWorkspace(ByVal sender As Object, ByVal worksapce As Workspace) Handles _CommunityService.AddingWorkspace
+    Private Sub _CommunityService_AddingWorkspace(ByVal sender As Object, ByVal workspace As Workspace) Handles _CommunityService.AddingWorkspace
 
         StatusBar1.Items.Add(New System.Windows.Controls.Label() With {.Content = "Transferring workspace", .Height = 36, .Background = New SolidColorBrush(Colors.Transparent)})
 

@@ -348,19 +348,19 @@ Public Class DynamicVisualsApplication
         If _Workspace.Environment.Things.Count > 0 Then
             For Each thing In _Workspace.Environment.Things
                 If thing.Events.Count > 0 Then
-                    For Each eventy In thing.Events
-                        If eventy.Commands.Count > 0 Then
+                    For Each evnt In thing.Events
+                        If evnt.Commands.Count > 0 Then
                             ' The index is found first and the item removed after the loop.
                             ' Removing inside the For Each would change the collection being
                             ' enumerated and throw.
                             Dim index As Integer = -1
-                            For Each command As ICommand In eventy.Commands
+                            For Each command As ICommand In evnt.Commands
                                 If command.CommandId = commandId Then
-                                    index = eventy.Commands.IndexOf(command)
+                                    index = evnt.Commands.IndexOf(command)
                                 End If
                             Next
                             If index > -1 Then
-                                eventy.Commands.RemoveAt(index)
+                                evnt.Commands.RemoveAt(index)
                                 ' This leaves only the loop over this thing's events. Later things
                                 ' are still searched.
                                 Exit For
@@ -1111,12 +1111,12 @@ Public Class DynamicVisualsApplication
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then
-                Dim array As List(Of IThing) = _Workspace.Environment.Things
-                Dim index As Integer = array.IndexOf(DirectCast(_Selection, IThing))
+                Dim things As List(Of IThing) = _Workspace.Environment.Things
+                Dim index As Integer = things.IndexOf(DirectCast(_Selection, IThing))
                 ' IndexOf returns -1 for a selection that is no longer in the list, and nothing
                 ' moves.
-                If index > -1 AndAlso index < array.Count - 1 Then
-                    MoveFromTo(array, index, index + 1)
+                If index > -1 AndAlso index < things.Count - 1 Then
+                    MoveFromTo(things, index, index + 1)
                 End If
             End If
         End If
@@ -1134,10 +1134,10 @@ Public Class DynamicVisualsApplication
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then
-                Dim array As List(Of IThing) = _Workspace.Environment.Things
-                Dim index As Integer = array.IndexOf(DirectCast(_Selection, IThing))
-                If index > -1 AndAlso index < array.Count - 1 Then
-                    MoveFromTo(array, index, array.Count - 1)
+                Dim things As List(Of IThing) = _Workspace.Environment.Things
+                Dim index As Integer = things.IndexOf(DirectCast(_Selection, IThing))
+                If index > -1 AndAlso index < things.Count - 1 Then
+                    MoveFromTo(things, index, things.Count - 1)
                 End If
             End If
         End If
@@ -1154,10 +1154,10 @@ Public Class DynamicVisualsApplication
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then
-                Dim array As List(Of IThing) = _Workspace.Environment.Things
-                Dim index As Integer = array.IndexOf(DirectCast(_Selection, IThing))
+                Dim things As List(Of IThing) = _Workspace.Environment.Things
+                Dim index As Integer = things.IndexOf(DirectCast(_Selection, IThing))
                 If index > -1 AndAlso index > 0 Then
-                    MoveFromTo(array, index, index - 1)
+                    MoveFromTo(things, index, index - 1)
                 End If
             End If
         End If
@@ -1174,10 +1174,10 @@ Public Class DynamicVisualsApplication
         RecordUndo()
         If _Selection IsNot Nothing Then
             If _Selection.GetType.Equals(GetType(Thing)) Then
-                Dim array As List(Of IThing) = _Workspace.Environment.Things
-                Dim index As Integer = array.IndexOf(DirectCast(_Selection, IThing))
+                Dim things As List(Of IThing) = _Workspace.Environment.Things
+                Dim index As Integer = things.IndexOf(DirectCast(_Selection, IThing))
                 If index > -1 AndAlso index > 0 Then
-                    MoveFromTo(array, index, 0)
+                    MoveFromTo(things, index, 0)
                 End If
             End If
         End If

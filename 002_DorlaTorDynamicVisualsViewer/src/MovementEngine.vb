@@ -30,7 +30,7 @@ Public Class MovementEngine
         Return movement.MovementId
     End Function
 
-    Private Sub _Timer_Elapsed(sender As Object, e As EventArgs) Handles _Timer.Tick
+    Private Sub _Timer_Tick(sender As Object, e As EventArgs) Handles _Timer.Tick
         Dim toRemove As New List(Of Movement)
         If _Movements.Count > 0 Then
             For Each movement As IMovement In _Movements

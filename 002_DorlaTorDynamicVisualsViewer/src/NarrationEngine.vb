@@ -28,16 +28,16 @@ Public Class NarrationEngine
     Private Function GetUrl(text As String)
         Dim url As String = ""
         If text IsNot Nothing Then
-            Dim i As Integer = text.IndexOf("http://", StringComparison.OrdinalIgnoreCase)
-            Dim ii As Integer = text.IndexOf(" ", i)
-            If ii < 0 Then ii = text.Length
-            Dim length As Integer = ii - i
-            url = text.Substring(i, length)
+            Dim start As Integer = text.IndexOf("http://", StringComparison.OrdinalIgnoreCase)
+            Dim urlEnd As Integer = text.IndexOf(" ", start)
+            If urlEnd < 0 Then urlEnd = text.Length
+            Dim length As Integer = urlEnd - start
+            url = text.Substring(start, length)
         End If
         Return url
     End Function
 
-    Private Sub _Timer_Elapsed(sender As Object, e As EventArgs) Handles _Timer.Tick
+    Private Sub _Timer_Tick(sender As Object, e As EventArgs) Handles _Timer.Tick
         Dim toRemove As New List(Of Narration)
         Dim narrateString As String = ""
         If _Narrations.Count > 0 Then

@@ -285,7 +285,7 @@ Partial Public Class Page
     End Sub
 
 
-    Private Sub Presenter2DCanvas_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles PresenterCanvas.MouseLeftButtonDown
+    Private Sub PresenterCanvas_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles PresenterCanvas.MouseLeftButtonDown
         If Not _MouseHandled Then
             Canvas.SetLeft(EventsList, -800)
             Canvas.SetTop(EventsList, -800)

@@ -4,11 +4,11 @@ Public Class WebRequest
     ''' Fetches the text the URL returns, waiting for it; an empty string when that fails.
     ''' </summary>
     Public Shared Function GetWebRequest(url As String) As String
-        Dim narrateText As String = ""
+        Dim text As String = ""
         Try
-            narrateText = New System.Net.WebClient().DownloadString(url)
+            text = New System.Net.WebClient().DownloadString(url)
         Catch ex As Exception
         End Try
-        Return narrateText
+        Return text
     End Function
 End Class

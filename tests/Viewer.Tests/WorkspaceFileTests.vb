@@ -125,8 +125,8 @@ Public Class WorkspaceFileTests
         Public Event WorkspaceRetrieved(sender As Object, workspace As Workspace) Implements ICommunityService.WorkspaceRetrieved
         Public Event LibraryAdded(sender As Object, library As Library, uploadId As Guid) Implements ICommunityService.LibraryAdded
         Public Event AddingLibrary(sender As Object, library As Library) Implements ICommunityService.AddingLibrary
-        Public Event AddingWorkspace(sender As Object, worksapce As Workspace) Implements ICommunityService.AddingWorkspace
-        Public Event WorkspaceAdded(sender As Object, worksapce As Workspace, uploadId As Guid) Implements ICommunityService.WorkspaceAdded
+        Public Event AddingWorkspace(sender As Object, workspace As Workspace) Implements ICommunityService.AddingWorkspace
+        Public Event WorkspaceAdded(sender As Object, workspace As Workspace, uploadId As Guid) Implements ICommunityService.WorkspaceAdded
         Public Event CommentMade(sender As Object, comment As ContentInfoComment) Implements ICommunityService.CommentMade
         Public Event Searching(sender As Object, query As String) Implements ICommunityService.Searching
         Public Event Searched(sender As Object, results() As ContentInfo) Implements ICommunityService.Searched

@@ -237,8 +237,8 @@ Namespace Services
                             For Each embeddedLibrary In Libraries.Library.FromXml(xaml)
                                 RaiseEvent LibraryRetrieved(Me, embeddedLibrary)
                             Next
-                            Dim workspaces As IWorkspace = Workspace.FromXml(xaml)
-                            RaiseEvent WorkspaceRetrieved(Me, CType(workspaces, Workspace))
+                            Dim retrievedWorkspace As IWorkspace = Workspace.FromXml(xaml)
+                            RaiseEvent WorkspaceRetrieved(Me, CType(retrievedWorkspace, Workspace))
                         End If
                     Else
                         MessageBox.Show(XamlAcceptor.GetNotAcceptXamlMessage(xaml))
