@@ -59,7 +59,7 @@ Public Class CommandEngine
         End If
     End Sub
 
-    Private Function GetUrl(ByVal text As String)
+    Private Function GetUrl(ByVal text As String) As String
         Dim urlFound As String = ""
         If text IsNot Nothing Then
             Dim start As Integer = text.IndexOf("http://", StringComparison.OrdinalIgnoreCase)

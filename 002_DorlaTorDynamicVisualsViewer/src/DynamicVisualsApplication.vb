@@ -14,7 +14,7 @@ Public Class DynamicVisualsApplication
     Public Event Redone(ByVal sender As IApplication, ByVal previousWorkspace As IWorkspace) Implements IApplication.Redone
     Public Event Undone(ByVal sender As IApplication, ByVal previousWorkspace As IWorkspace) Implements IApplication.Undone
 
-    Public Event AddedLibrary(ByVal sender As IApplication, ByVal library As libraries.Library) Implements IApplication.AddedLibrary
+    Public Event AddedLibrary(ByVal sender As IApplication, ByVal library As Libraries.Library) Implements IApplication.AddedLibrary
     Public Event SettedWayPointLocation(sender As IApplication) Implements IApplication.SettedWayPointLocation
     Public Event SettingWayPointLocation(sender As IApplication, ByRef cancel As Boolean) Implements IApplication.SettingWayPointLocation
     Public Event ClipboardCopied(ByVal sender As IApplication) Implements IApplication.ClipboardCopied
@@ -684,8 +684,8 @@ Public Class DynamicVisualsApplication
                                 Dim retrievedObject As Object = _CommunityService.GetContentNow(libraryId)
                                 ' Only an object whose runtime type is exactly Library is
                                 ' accepted. Nothing or any other type counts as not found.
-                                If retrievedObject IsNot Nothing AndAlso retrievedObject.GetType.Equals(GetType(libraries.Library)) Then
-                                    Dim library As Libraries.Library = DirectCast(retrievedObject, libraries.Library)
+                                If retrievedObject IsNot Nothing AndAlso retrievedObject.GetType.Equals(GetType(Libraries.Library)) Then
+                                    Dim library As Libraries.Library = DirectCast(retrievedObject, Libraries.Library)
                                     _ResourceEngine.AddLibrary(library)
                                     foundCount += 1
                                 End If
@@ -1202,8 +1202,8 @@ Public Class DynamicVisualsApplication
                     If missingLibraryIds.Count > 0 Then
                         For Each libraryId As System.Guid In missingLibraryIds
                             Dim retrievedObject As Object = _CommunityService.GetContentNow(libraryId)
-                            If retrievedObject IsNot Nothing AndAlso retrievedObject.GetType.Equals(GetType(libraries.Library)) Then
-                                Dim library As Libraries.Library = DirectCast(retrievedObject, libraries.Library)
+                            If retrievedObject IsNot Nothing AndAlso retrievedObject.GetType.Equals(GetType(Libraries.Library)) Then
+                                Dim library As Libraries.Library = DirectCast(retrievedObject, Libraries.Library)
                                 _ResourceEngine.AddLibrary(library)
                                 foundCount += 1
                             End If

@@ -8,7 +8,7 @@ Public Class MoveThingCommand
     Public Property Delay As Integer Implements ICommand.Delay
     Public Property Name As String = "MoveThing" Implements ICommand.Name
 
-    Public Shared Function GetName() As Object
+    Public Shared Function GetName() As String
         Return "MoveThing"
     End Function
 

@@ -1,4 +1,4 @@
-Public Class [Movement]
+Public Class Movement
     Implements IMovement
 
     ''' <summary>

@@ -85,7 +85,7 @@ Public Class MovementEngine
     End Sub
 
     Public Sub New()
-        _Timer = New System.Windows.Threading.DispatcherTimer
+        _Timer = New DispatcherTimer
         _Timer.Interval = New TimeSpan(0, 0, 0, 0, _Interval)
         ' The timer runs from construction on. Workspace must be set before a movement is
         ' added, since each tick looks the thing up there.

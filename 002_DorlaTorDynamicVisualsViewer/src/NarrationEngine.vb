@@ -25,7 +25,7 @@ Public Class NarrationEngine
         Return n.NarrationId
     End Function
 
-    Private Function GetUrl(text As String)
+    Private Function GetUrl(text As String) As String
         Dim url As String = ""
         If text IsNot Nothing Then
             Dim start As Integer = text.IndexOf("http://", StringComparison.OrdinalIgnoreCase)

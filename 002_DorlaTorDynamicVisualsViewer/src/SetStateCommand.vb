@@ -11,7 +11,7 @@ Public Class SetStateCommand
     Public Property ThingId As Guid
     Public Property VisualText As String
 
-    Public Shared Function GetName() As Object
+    Public Shared Function GetName() As String
         Return "SetState"
     End Function
 

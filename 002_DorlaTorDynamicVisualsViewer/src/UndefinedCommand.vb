@@ -5,7 +5,7 @@ Public Class UndefinedCommand
     Public Property Delay As Integer Implements ICommand.Delay
     Public Property Name As String = "Undefined" Implements ICommand.Name
 
-    Public Shared Function GetName() As Object
+    Public Shared Function GetName() As String
         Return "Undefined"
     End Function
 

@@ -153,12 +153,12 @@ Namespace Services
         Private _User As String
         Private _Password() As Byte
 
-        Public Shadows ReadOnly Property User As String Implements ICommunityService.User
+        Public ReadOnly Property User As String Implements ICommunityService.User
             Get
                 Return _User
             End Get
         End Property
-        Public Shadows ReadOnly Property Password() As Byte() Implements ICommunityService.Password
+        Public ReadOnly Property Password() As Byte() Implements ICommunityService.Password
             Get
                 Return _Password
             End Get
