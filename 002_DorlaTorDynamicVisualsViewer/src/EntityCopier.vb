@@ -45,8 +45,7 @@ Public Class EntityCopier
                         Select Case condition.GetType
                             Case GetType(IsThingStateCondition)
                                 Dim tsc As IsThingStateCondition = condition
-                                Dim tscCopy As New IsThingStateCondition With {.ConditionId = tsc.ConditionId, .State = tsc.State, .ThingId = tsc.ThingId}
-                                conditionCopy = tscCopy
+                                conditionCopy = New IsThingStateCondition With {.ConditionId = tsc.ConditionId, .State = tsc.State, .ThingId = tsc.ThingId}
                         End Select
 
                         If conditionCopy IsNot Nothing Then
@@ -69,23 +68,19 @@ Public Class EntityCopier
                         Select Case command.Name
                             Case MoveThingCommand.GetName
                                 Dim movecommand As MoveThingCommand = command
-                                Dim movecommandCopy As New MoveThingCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = movecommand.Duration, .Point = movecommand.Point, .ThingId = movecommand.ThingId}
-                                commandCopy = movecommandCopy
+                                commandCopy = New MoveThingCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = movecommand.Duration, .Point = movecommand.Point, .ThingId = movecommand.ThingId}
 
                             Case ExecuteEventCommand.GetName
                                 Dim executecommand As ExecuteEventCommand = command
-                                Dim executecommandCopy As New ExecuteEventCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .EventId = executecommand.EventId, .ThingId = executecommand.ThingId}
-                                commandCopy = executecommandCopy
+                                commandCopy = New ExecuteEventCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .EventId = executecommand.EventId, .ThingId = executecommand.ThingId}
 
                             Case SetStateCommand.GetName
                                 Dim setStateSource As SetStateCommand = command
-                                Dim setstatecommandCopy As New SetStateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .State = setStateSource.State, .ThingId = setStateSource.ThingId, .VisualText = setStateSource.VisualText}
-                                commandCopy = setstatecommandCopy
+                                commandCopy = New SetStateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .State = setStateSource.State, .ThingId = setStateSource.ThingId, .VisualText = setStateSource.VisualText}
 
                             Case NarrateCommand.GetName
                                 Dim narrateSource As NarrateCommand = command
-                                Dim narratecommandCopy As New NarrateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = narrateSource.Duration, .Text = narrateSource.Text}
-                                commandCopy = narratecommandCopy
+                                commandCopy = New NarrateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = narrateSource.Duration, .Text = narrateSource.Text}
                         End Select
                         whenCopy.Commands.Add(commandCopy)
                     Next
@@ -101,48 +96,42 @@ Public Class EntityCopier
                 ' States gets a new list, so adding or removing states on the copy leaves the
                 ' source thing's list alone.
                 Dim thingCopy As New Thing With {.Location = sourceThing.Location, .LibraryId = sourceThing.LibraryId, .Name = sourceThing.Name, .Size = sourceThing.Size, .State = sourceThing.State, .States = New List(Of String)(sourceThing.States.ToArray), .ThingId = sourceThing.ThingId, .LibraryItemName = sourceThing.LibraryItemName, .XAML = sourceThing.XAML, .VisualText = sourceThing.VisualText}
-                Dim thingCopyI As IThing = thingCopy
-                environmentCopy.Things.Add(thingCopyI)
+                environmentCopy.Things.Add(thingCopy)
 
                 'events
                 If sourceThing.Events.Count > 0 Then
                     For Each evnt As IEvent In sourceThing.Events
                         Dim eventCopy As New [Event] With {.EventId = evnt.EventId, .Name = evnt.Name}
-                        Dim eventCopyI As IEvent = eventCopy
                         ' The event is attached before its commands are filled in. It is the
                         ' same object, so the commands added below still show up on the thing.
-                        thingCopy.Events.Add(eventCopyI)
+                        thingCopy.Events.Add(eventCopy)
 
                         'commands
                         If evnt.Commands.Count > 0 Then
                             For Each command As ICommand In evnt.Commands
                                 ' Same placeholder rule as for when commands: an unknown Name
                                 ' keeps its slot as a new UndefinedCommand.
-                                Dim commandCopyI As ICommand = New UndefinedCommand
+                                Dim commandCopy As ICommand = New UndefinedCommand
 
                                 Select Case command.Name
                                     Case MoveThingCommand.GetName
                                         Dim movecommand As MoveThingCommand = command
-                                        Dim movecommandCopy As New MoveThingCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = movecommand.Duration, .Point = movecommand.Point, .ThingId = movecommand.ThingId}
-                                        commandCopyI = movecommandCopy
+                                        commandCopy = New MoveThingCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = movecommand.Duration, .Point = movecommand.Point, .ThingId = movecommand.ThingId}
 
                                     Case ExecuteEventCommand.GetName
                                         Dim executecommand As ExecuteEventCommand = command
-                                        Dim executecommandCopy As New ExecuteEventCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .EventId = executecommand.EventId, .ThingId = executecommand.ThingId}
-                                        commandCopyI = executecommandCopy
+                                        commandCopy = New ExecuteEventCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .EventId = executecommand.EventId, .ThingId = executecommand.ThingId}
 
                                     Case SetStateCommand.GetName
                                         Dim setStateSource As SetStateCommand = command
-                                        Dim setstatecommandCopy As New SetStateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .State = setStateSource.State, .ThingId = setStateSource.ThingId, .VisualText = setStateSource.VisualText}
-                                        commandCopyI = setstatecommandCopy
+                                        commandCopy = New SetStateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .State = setStateSource.State, .ThingId = setStateSource.ThingId, .VisualText = setStateSource.VisualText}
 
                                     Case NarrateCommand.GetName
                                         Dim narrateSource As NarrateCommand = command
-                                        Dim narratecommandCopy As New NarrateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = narrateSource.Duration, .Text = narrateSource.Text}
-                                        commandCopyI = narratecommandCopy
+                                        commandCopy = New NarrateCommand With {.CommandId = command.CommandId, .Delay = command.Delay, .Duration = narrateSource.Duration, .Text = narrateSource.Text}
 
                                 End Select
-                                eventCopy.Commands.Add(commandCopyI)
+                                eventCopy.Commands.Add(commandCopy)
                             Next
 
 

@@ -19,8 +19,7 @@ Public Class ExecuteEventCommand
     ''' Name is not copied; the clone takes the default value.
     ''' </summary>
     Public Function Clone() As ICommand Implements ICommand.Clone
-        Dim commandCopy As New ExecuteEventCommand With {.CommandId = Me.CommandId, .Delay = Me.Delay, .EventId = Me.EventId, .ThingId = Me.ThingId}
-        Return commandCopy
+        Return New ExecuteEventCommand With {.CommandId = Me.CommandId, .Delay = Me.Delay, .EventId = Me.EventId, .ThingId = Me.ThingId}
     End Function
 
 End Class

@@ -24,10 +24,9 @@ Public Class WhenEngine
     End Function
 
     Private Sub _CommandEngine_CommandFired(command As ICommand) Handles _CommandEngine.CommandFired
-        Dim name As String = command.Name
         ' Only SetState commands trigger rule evaluation. Every other command name is ignored
         ' here.
-        Select Case name
+        Select Case command.Name
             Case SetStateCommand.GetName
                 EvaluateSetStateCommand(command)
         End Select

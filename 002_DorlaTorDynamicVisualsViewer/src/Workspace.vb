@@ -196,8 +196,7 @@ Public Class Workspace
 
                                 Case SetStateCommand.GetName()
                                     Dim stateThingElement As XElement = commandElement.Elements().ElementAt(0)
-                                    Dim visualText As String = Nothing
-                                    visualText = stateThingElement.Value
+                                    Dim visualText As String = stateThingElement.Value
                                     Dim stateCommand As New SetStateCommand
                                     stateCommand.CommandId = New System.Guid(commandElement.Attribute("ID").Value)
                                     stateCommand.Delay = Int32.Parse(commandElement.Attribute("Delay").Value)
