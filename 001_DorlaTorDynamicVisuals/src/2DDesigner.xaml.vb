@@ -1,4 +1,3 @@
-Imports DorlaTor.DynamicVisuals.Libraries
 Imports DorlaTor.DynamicVisuals.Controls
 Imports System.Text
 Imports System.IO

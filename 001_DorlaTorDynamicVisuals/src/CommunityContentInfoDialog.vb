@@ -1,5 +1,3 @@
-Imports DorlaTor.DynamicVisuals.Services
-
 Public Class CommunityContentInfoDialog
     Private _ContentInfo As ContentInfo
 

@@ -1,4 +1,3 @@
-Imports DorlaTor.DynamicVisuals.Libraries
 Imports System.Windows.Ink
 Imports System.Windows.Controls
 Imports System.Windows.Media.Animation

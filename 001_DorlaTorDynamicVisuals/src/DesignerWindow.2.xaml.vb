@@ -3,7 +3,6 @@ Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Media
 Imports System.Windows.Threading
-Imports DorlaTor.DynamicVisuals.Exceptions
 
 Partial Public Class DesignerWindow
     Inherits System.Windows.Window

@@ -1,10 +1,5 @@
-Imports DorlaTor.DynamicVisuals.ApplicationExtensions
-Imports DorlaTor.DynamicVisuals.Libraries
-Imports DorlaTor.DynamicVisuals.ThingExtensions
 Imports System.Windows.Controls
 Imports System.Windows.Shapes
-Imports DorlaTor.DynamicVisuals.EntityExtensions
-Imports DorlaTor.DynamicVisuals.Engines
 Imports System.Windows.Media
 Imports System.Windows.Markup
 Imports System.Windows.Input

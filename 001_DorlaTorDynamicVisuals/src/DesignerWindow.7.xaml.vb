@@ -7,9 +7,6 @@ Imports System.Windows.Markup
 Imports System.Windows.Media
 Imports System.Windows.Shapes
 Imports System.Xml.Serialization
-Imports DorlaTor.DynamicVisuals.Services
-Imports DorlaTor.DynamicVisuals.Design
-Imports DorlaTor.DynamicVisuals.Libraries
 Imports Forms = System.Windows.Forms
 
 Partial Public Class DesignerWindow
