@@ -100,7 +100,7 @@ Partial Public Class DesignerWindow
     ''' <summary>
     ''' Every press records its canvas position; a later Move Here uses it as the target point.
     ''' </summary>
-    Private Sub Designer2DCanvas_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles DesignerCanvas.MouseDown
+    Private Sub DesignerCanvas_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles DesignerCanvas.MouseDown
 
         Dim _MousePos As System.Windows.Point
 
@@ -156,7 +156,7 @@ Partial Public Class DesignerWindow
 
     End Sub
 
-    Private Sub Designer2DCanvas_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles DesignerCanvas.MouseUp
+    Private Sub DesignerCanvas_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles DesignerCanvas.MouseUp
 
     End Sub
 
@@ -825,7 +825,7 @@ Partial Public Class DesignerWindow
 
 #Region "Designer 2D Narration Menu Event Handlers"
 
-    Private Sub Designer2DNarrationMenu_MouseEnter(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles DesignerNarrationMenu.MouseEnter
+    Private Sub DesignerNarrationMenu_MouseEnter(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles DesignerNarrationMenu.MouseEnter
 
         If _Holding Then
 

@@ -66,7 +66,7 @@ Public Class CommandDialog
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         ' Any failed check clears this and keeps the dialog open, so the user can correct the
         ' entry. Nothing is written to _Command in that case.
-        Dim SuccessfullClose As Boolean = True
+        Dim successfulClose As Boolean = True
         Select Case CommandType.Text
             Case "Move" 'MoveThingCommand
                 Dim Properties As MoveThingProperties = CommandProperties.SelectedObject
@@ -89,13 +89,13 @@ Public Class CommandDialog
                 Dim SetStateThing As IThing = EntityFinder.GetThing(_Application.Workspace, Properties.Visual)
                 Dim SetStateValid As Boolean = SetStateThing IsNot Nothing AndAlso SetStateThing.States.Contains(Properties.State)
                 ' Both checks run, so the user may see two messages for one click.
-                If SetStateThing Is Nothing Then SuccessfullClose = False : MsgBox("The name is not valid.")
+                If SetStateThing Is Nothing Then successfulClose = False : MsgBox("The name is not valid.")
                 ' A state starting with "=" is accepted even if the thing does not list it. This
                 ' only helps when the name was found, since a missing thing has already failed the
                 ' close.
                 If SetStateValid = False AndAlso Properties.State.StartsWith("=") Then SetStateValid = True 'short cut to just enter "=" + an absolute url
-                If SetStateValid = False Then SuccessfullClose = False : MsgBox("The state is not valid.")
-                If SuccessfullClose = True Then
+                If SetStateValid = False Then successfulClose = False : MsgBox("The state is not valid.")
+                If successfulClose = True Then
                     Dim SetStateCommand As New SetStateCommand
                     SetStateCommand.CommandId = System.Guid.NewGuid
                     SetStateCommand.ThingId = SetStateThing.ThingId
@@ -110,9 +110,9 @@ Public Class CommandDialog
                 ' The event is looked up by thing name and event name. Both must resolve before
                 ' the command is built.
                 Dim [Event] As IEvent = If(Thing Is Nothing, Nothing, EntityFinder.GetEvent(_Application.Workspace, Properties.Visual, Properties.Event))
-                If Thing Is Nothing Then SuccessfullClose = False : MsgBox("The name is not valid.")
-                If [Event] Is Nothing Then SuccessfullClose = False : MsgBox("The state is not valid.")
-                If SuccessfullClose = True Then
+                If Thing Is Nothing Then successfulClose = False : MsgBox("The name is not valid.")
+                If [Event] Is Nothing Then successfulClose = False : MsgBox("The state is not valid.")
+                If successfulClose = True Then
                     Dim ExecuteEventCommand As New ExecuteEventCommand
                     ExecuteEventCommand.CommandId = System.Guid.NewGuid
                     ExecuteEventCommand.Delay = Milliseconds(Properties.Delay)
@@ -129,7 +129,7 @@ Public Class CommandDialog
                 NarrateCommand.Text = Properties.Text
                 _Command = NarrateCommand
         End Select
-        If SuccessfullClose = True Then
+        If successfulClose = True Then
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         End If

@@ -79,10 +79,10 @@ Public Class ConditionDialog
         ' With no matching thing or no state chosen, the previous Condition is kept, yet the
         ' dialog still closes with OK.
         If th Is Nothing = False AndAlso States.Text <> "" Then
-            Dim ca As New IsThingStateCondition
-            ca.ThingId = th.ThingId
-            ca.State = States.Text
-            _Condition = ca
+            Dim thingStateCondition As New IsThingStateCondition
+            thingStateCondition.ThingId = th.ThingId
+            thingStateCondition.State = States.Text
+            _Condition = thingStateCondition
         End If
 
         Me.DialogResult = System.Windows.Forms.DialogResult.OK

@@ -181,7 +181,7 @@ Partial Public Class DesignerWindow
         End If
     End Sub
 
-    Private Sub Window1_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+    Private Sub DesignerWindow_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
 
         Dim fileName As String
         Dim destination As String

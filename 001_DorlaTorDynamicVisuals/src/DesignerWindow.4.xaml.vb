@@ -140,19 +140,18 @@ Partial Public Class DesignerWindow
                         Dim mi As New Viewbox()
                         mi.Width = 24
                         mi.Height = 24
-                        Dim miv As Viewbox = mi
                         If String.IsNullOrEmpty(thing.XAML) OrElse Not XamlAcceptor.AcceptXaml(thing.XAML) Then
-                            miv.Child = _ResourceEngine.GetVisualWpf(thing.LibraryId, thing.LibraryItemName, state, Nothing)
+                            mi.Child = _ResourceEngine.GetVisualWpf(thing.LibraryId, thing.LibraryItemName, state, Nothing)
                         Else
                             Dim x As String = thing.XAML
                             If x.Contains("<abrv />") Then
                                 x = x.Replace("<abrv />", "").Replace("<RWH", "<Rectangle Width=""1"" Height=""1""")
                             End If
                             Dim s As New IO.MemoryStream(System.Text.Encoding.UTF8.GetBytes(x))
-                            miv.Child = CType(Markup.XamlReader.Load(s), UIElement)
+                            mi.Child = CType(Markup.XamlReader.Load(s), UIElement)
                             s.Close()
                         End If
-                        m_stateChangedToMenuItem.Icon = miv
+                        m_stateChangedToMenuItem.Icon = mi
                     End If
                     m_stateChangedToMenuItem.IsChecked = (thing.State = state)
                     m_stateChangedToMenuHeader.Items.Add(m_stateChangedToMenuItem)

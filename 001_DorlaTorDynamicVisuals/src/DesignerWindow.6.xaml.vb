@@ -82,20 +82,20 @@ Partial Public Class DesignerWindow
                 mscommand.CommandId = Guid.NewGuid
                 mscommand.Selection = Nothing
                 _Application.ApplicationEngine.FireCommand(mscommand)
-                Dim mssscommand As MakeSubSubSelectionApplicationCommand
-                mssscommand = New MakeSubSubSelectionApplicationCommand
-                mssscommand.CommandId = Guid.NewGuid
-                mssscommand.SubSubSelection = Nothing
-                _Application.ApplicationEngine.FireCommand(mssscommand)
+                Dim subSubSelectionCommand As MakeSubSubSelectionApplicationCommand
+                subSubSelectionCommand = New MakeSubSubSelectionApplicationCommand
+                subSubSelectionCommand.CommandId = Guid.NewGuid
+                subSubSelectionCommand.SubSubSelection = Nothing
+                _Application.ApplicationEngine.FireCommand(subSubSelectionCommand)
             End If
         End If
         ' The sub-selection always moves to the clicked criterion, whether or not the selection
         ' was cleared above.
-        Dim mscommand2 As MakeSubSelectionApplicationCommand
-        mscommand2 = New MakeSubSelectionApplicationCommand
-        mscommand2.CommandId = Guid.NewGuid
-        mscommand2.SubSelection = condition
-        _Application.ApplicationEngine.FireCommand(mscommand2)
+        Dim subSelectionCommand As MakeSubSelectionApplicationCommand
+        subSelectionCommand = New MakeSubSelectionApplicationCommand
+        subSelectionCommand.CommandId = Guid.NewGuid
+        subSelectionCommand.SubSelection = condition
+        _Application.ApplicationEngine.FireCommand(subSelectionCommand)
         Dim [when] As IWhen
         ' A criterion that no When owns still becomes the sub-selection, but no edit dialog opens.
         [when] = EntityFinder.GetWhenOfCondition(_Application.Workspace, condition.ConditionId)
@@ -122,11 +122,10 @@ Partial Public Class DesignerWindow
                 ' criterion at once. The insert still uses the index captured above.
                 _Application.ApplicationEngine.FireCommand(deleteCommand)
                 _Application.ApplicationEngine.FireCommand(insertCommand)
-                Dim mscommand As MakeSubSelectionApplicationCommand
-                mscommand = New MakeSubSelectionApplicationCommand
-                mscommand.CommandId = Guid.NewGuid
-                mscommand.SubSelection = insertCommand.Condition
-                _Application.ApplicationEngine.FireCommand(mscommand)
+                subSelectionCommand = New MakeSubSelectionApplicationCommand
+                subSelectionCommand.CommandId = Guid.NewGuid
+                subSelectionCommand.SubSelection = insertCommand.Condition
+                _Application.ApplicationEngine.FireCommand(subSelectionCommand)
             End If
         End If
     End Sub
@@ -217,11 +216,11 @@ Partial Public Class DesignerWindow
             ' The dialog starts from an IsThingStateCondition as the default kind of criterion.
             cDlg.Condition = New IsThingStateCondition
             If cDlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim icommand As InsertConditionApplicationCommand
-                icommand = New InsertConditionApplicationCommand
-                icommand.WhenId = [when].WhenId
-                icommand.Condition = cDlg.Condition
-                _Application.ApplicationEngine.FireCommand(icommand)
+                Dim insertCommand As InsertConditionApplicationCommand
+                insertCommand = New InsertConditionApplicationCommand
+                insertCommand.WhenId = [when].WhenId
+                insertCommand.Condition = cDlg.Condition
+                _Application.ApplicationEngine.FireCommand(insertCommand)
             End If
         End If
     End Sub
@@ -615,10 +614,10 @@ Partial Public Class DesignerWindow
                         ' event whose id matches is expanded.
                         If _Application.SubSelection IsNot Nothing Then
                             If _Application.SubSelection.GetType.Equals(GetType([Event])) Then
-                                Dim es As IEvent
-                                es = CType(_Application.SubSelection, IEvent)
+                                Dim subSelectedEvent As IEvent
+                                subSelectedEvent = CType(_Application.SubSelection, IEvent)
                                 eventsSubItem.IsExpanded = True
-                                eventItem.IsExpanded = (e.EventId = es.EventId)
+                                eventItem.IsExpanded = (e.EventId = subSelectedEvent.EventId)
                             End If
                         End If
                         If e.Commands.Count > 0 Then

@@ -153,8 +153,8 @@ Partial Public Class DesignerWindow
     'such as from network or storage devices. Workflows which are initiated from internal user input
     'such menu or button selections are handled within the IApplicationEngine rules where possible.
     Private Sub _CommunityService_WorkspaceAdded(ByVal sender As Object, ByVal workspace As Workspace, ByVal uploadId As Guid) Handles _CommunityService.WorkspaceAdded
-        Dim cwd As New CommunityWorkspaceDialog With {.Workspace = workspace, .UploadId = uploadId}
-        cwd.ShowDialog()
+        Dim dialog As New CommunityWorkspaceDialog With {.Workspace = workspace, .UploadId = uploadId}
+        dialog.ShowDialog()
     End Sub
 
     Private Sub _CommunityService_WorkspaceRetrieved(ByVal sender As Object, ByVal workspace As Workspace) Handles _CommunityService.WorkspaceRetrieved
@@ -180,7 +180,7 @@ Partial Public Class DesignerWindow
     Private Sub CommunityResultsListView_SelectionChanged(ByVal sender As Object, ByVal e As System.Windows.Controls.SelectionChangedEventArgs) Handles CommunityResultsListView.SelectionChanged
     End Sub
 
-    Private Function RemoveNoneShareableLibraries(ByVal list As Library()) As Library()
+    Private Function RemoveNonShareableLibraries(ByVal list As Library()) As Library()
 
         Dim result As New List(Of Library)
         If list.Count > 0 Then
@@ -203,10 +203,10 @@ Partial Public Class DesignerWindow
         RefreshEnvironmentTree()
         Dim itm As IThing = GetThing(visual.RepresentId)
         If itm IsNot Nothing Then
-            Dim cnva As Canvas = Nothing
+            Dim visualCanvas As Canvas = Nothing
 
             If String.IsNullOrEmpty(itm.XAML) OrElse Not XamlAcceptor.AcceptXaml(itm.XAML) Then
-                cnva = _ResourceEngine.GetVisualWpf(itm.LibraryId, itm.LibraryItemName, itm.State, Nothing)
+                visualCanvas = _ResourceEngine.GetVisualWpf(itm.LibraryId, itm.LibraryItemName, itm.State, Nothing)
             Else
                 Dim stream As MemoryStream
                 Dim xaml As String = itm.XAML
@@ -215,20 +215,20 @@ Partial Public Class DesignerWindow
                 End If
                 stream = New MemoryStream(System.Text.Encoding.UTF8.GetBytes(xaml))
 
-                cnva = XamlReader.Load(stream)
+                visualCanvas = XamlReader.Load(stream)
                 stream.Close()
             End If
-            itm.Tag = cnva
-            If cnva IsNot Nothing Then
-                cnva.Tag = visual
-                cnva.SetValue(Canvas.LeftProperty, itm.Location.X - cnva.Width / 2)
-                cnva.SetValue(Canvas.TopProperty, itm.Location.Z - cnva.Height / 2)
-                AddHandler cnva.MouseDown, AddressOf Visual_MouseDown
-                AddHandler cnva.MouseUp, AddressOf Visual_MouseUp
-                DesignerCanvas.Children.Add(cnva)
+            itm.Tag = visualCanvas
+            If visualCanvas IsNot Nothing Then
+                visualCanvas.Tag = visual
+                visualCanvas.SetValue(Canvas.LeftProperty, itm.Location.X - visualCanvas.Width / 2)
+                visualCanvas.SetValue(Canvas.TopProperty, itm.Location.Z - visualCanvas.Height / 2)
+                AddHandler visualCanvas.MouseDown, AddressOf Visual_MouseDown
+                AddHandler visualCanvas.MouseUp, AddressOf Visual_MouseUp
+                DesignerCanvas.Children.Add(visualCanvas)
                 AddHandler itm.LocationChanged, AddressOf ThingLocation_Changed
                 AddHandler itm.StateChanged, AddressOf ThingState_Changed
-                InitializeThingContextMenus(cnva, itm)
+                InitializeThingContextMenus(visualCanvas, itm)
             End If
         End If
     End Sub

@@ -192,8 +192,8 @@ Public Class PresenterWindow
         If e.AddedItems.Count > 0 Then
             Dim selectedItem As ListBoxItem = CType(e.AddedItems(0), ListBoxItem)
             Dim evnt As IEvent = selectedItem.Tag
-            Dim command1 As New ExecuteEventCommand With {.ThingId = _LastSelectedThing.ThingId, .EventId = evnt.EventId}
-            Me.Presenter.Application.CommandEngine.FireCommand(command1)
+            Dim executeEvent As New ExecuteEventCommand With {.ThingId = _LastSelectedThing.ThingId, .EventId = evnt.EventId}
+            Me.Presenter.Application.CommandEngine.FireCommand(executeEvent)
             EventsList.UnselectAll()
             EventsList.Visibility = Windows.Visibility.Hidden
         End If
@@ -219,11 +219,11 @@ Public Class PresenterWindow
         InitializeView()
     End Sub
 
-    Private Sub _Presenter2D_Updated(ByVal sender As Object) Handles _Presenter.Updated
+    Private Sub _Presenter_Updated(ByVal sender As Object) Handles _Presenter.Updated
         Me.Title = GetWindowTitle()
     End Sub
 
-    Private Sub Presenter2DCanvas_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles PresenterCanvas.MouseDown
+    Private Sub PresenterCanvas_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.MouseButtonEventArgs) Handles PresenterCanvas.MouseDown
         'hide the events list
         EventsList.Visibility = Windows.Visibility.Hidden
     End Sub
