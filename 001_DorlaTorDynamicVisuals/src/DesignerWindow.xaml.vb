@@ -8,7 +8,7 @@ Partial Public Class DesignerWindow
 
     Private WithEvents _Toolbox As Toolbox
     Private WithEvents _ResourceEngine As IResourceEngine
-    Private WithEvents _StandardDesignerToolbar As StandardDesignerToolbor
+    Private WithEvents _StandardDesignerToolbar As StandardDesignerToolbar
     Private _Holding As Boolean = False
     Private _Icon2DWidth = 40
     Private _Icon2DHeight = 40

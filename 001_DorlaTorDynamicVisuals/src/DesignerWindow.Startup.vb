@@ -276,7 +276,7 @@ Partial Public Class DesignerWindow
         Dim toolbarMenuItem As MenuItem
         Dim element As IToolbarElement
         Dim toolbarButton As IToolbarButton
-        _StandardDesignerToolbar = New StandardDesignerToolbor
+        _StandardDesignerToolbar = New StandardDesignerToolbar
         _StandardDesignerToolbar.Application = _Application
         If _StandardDesignerToolbar.Elements.Count > 0 Then
             For Each element In _StandardDesignerToolbar.Elements

@@ -21,7 +21,7 @@ End Interface
 ''' The designer's standard toolbar. Workspace and history buttons act on the application; the
 ''' others are handed to the window through CommandSelected.
 ''' </summary>
-Public Class StandardDesignerToolbor
+Public Class StandardDesignerToolbar
 
     Public Event CommandSelected(ByVal sender As Object, ByVal command As String)
 
@@ -77,9 +77,9 @@ Public Class StandardDesignerToolbor
     Private Class ToolbarButton
         Implements IToolbarButton
 
-        Private ReadOnly _Owner As StandardDesignerToolbor
+        Private ReadOnly _Owner As StandardDesignerToolbar
 
-        Public Sub New(ByVal owner As StandardDesignerToolbor)
+        Public Sub New(ByVal owner As StandardDesignerToolbar)
             _Owner = owner
         End Sub
 
