@@ -432,26 +432,26 @@ Partial Public Class DesignerWindow
     ''' </summary>
     Private Function GetMostUsedColor(ByVal dictionary As Dictionary(Of String, Integer)) As String
 
-        Dim _KeyWithHighestValue As Integer = 0
+        Dim _HighestValue As Integer = 0
 
-        Dim _KeyThing As String = ""
+        Dim _KeyWithHighestValue As String = ""
 
         If dictionary.Count > 0 Then
 
-            _KeyThing = dictionary.Keys(0)
+            _KeyWithHighestValue = dictionary.Keys(0)
 
-            _KeyWithHighestValue = dictionary.Values(0)
+            _HighestValue = dictionary.Values(0)
 
             For Each _KeyValuePair As KeyValuePair(Of String, Integer) In dictionary
-                If _KeyValuePair.Value > _KeyWithHighestValue Then
-                    _KeyThing = _KeyValuePair.Key
-                    _KeyWithHighestValue = _KeyValuePair.Value
+                If _KeyValuePair.Value > _HighestValue Then
+                    _KeyWithHighestValue = _KeyValuePair.Key
+                    _HighestValue = _KeyValuePair.Value
                 End If
             Next
 
         End If
 
-        Return _KeyThing
+        Return _KeyWithHighestValue
 
     End Function
 
